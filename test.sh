@@ -1,0 +1,26 @@
+#!/usr/bin/env bash
+# Installs what is missing, lays the device stand-in, builds the suite and runs its tests under a
+# display. Run as root.
+set -euo pipefail
+cd "$(dirname "$0")"
+
+missing=""
+for package in mono-complete xvfb gcab; do
+    dpkg -s "$package" >/dev/null 2>&1 || missing="$missing $package"
+done
+if [ -n "$missing" ]; then
+    apt-get update -qq
+    DEBIAN_FRONTEND=noninteractive apt-get install -y -qq $missing
+fi
+
+sh stubs/device/setup.sh
+
+if [ -z "${DISPLAY:-}" ]; then
+    Xvfb :97 -screen 0 1024x768x24 >/dev/null 2>&1 &
+    trap 'kill $!' EXIT
+    export DISPLAY=:97
+    sleep 1
+fi
+export MONO_IOMAP=all
+
+dotnet test Suite.slnx
