@@ -85,8 +85,8 @@ namespace TundraUpdate
 
         public static string ApplicationPath()
         {
-            string CodeBase = System.Reflection.Assembly.GetExecutingAssembly().GetName().CodeBase.ToLower();
-            return System.IO.Path.GetDirectoryName(CodeBase);
+            string CodeBase = new Uri(System.Reflection.Assembly.GetExecutingAssembly().GetName().CodeBase).LocalPath;
+            return System.IO.Path.GetDirectoryName(CodeBase).Replace('/', '\\');
         }
     } 
 }

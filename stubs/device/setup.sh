@@ -1,8 +1,9 @@
 #!/bin/sh
 # Device stand-in: lays the handheld's folders at this machine's root and puts a small stand-in
 # program under each device program path. Each one records its path and arguments in
-# /var/log/device.log. The device ignores case, so every other spelling that the code uses of a
-# folder is a link to the one folder. Run once as root.
+# /var/log/device.log; the .cab installer \windows\wceload.exe also installs (wceload.sh). The
+# device ignores case, so every other spelling that the code uses of a folder is a link to the one
+# folder. Run once as root.
 set -e
 here=$(cd "$(dirname "$0")" && pwd)
 log=/var/log/device.log
@@ -28,3 +29,4 @@ for program in /windows/ctlpnl.exe /windows/explorer.exe /windows/iesample.exe /
     printf '#!/bin/sh\necho "$0 $*" >> %s\n' $log > "$program"
     chmod 755 "$program"
 done
+cp "$here/wceload.sh" /windows/wceload.exe && chmod 755 /windows/wceload.exe
