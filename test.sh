@@ -23,4 +23,9 @@ if [ -z "${DISPLAY:-}" ]; then
 fi
 export MONO_IOMAP=all
 
-dotnet test Suite.slnx
+# TechConsole's PROXY pings only from a networked host: as on a Debian install, the tests see this
+# machine's name at 127.0.1.1, in a mount namespace of their own (/etc/hosts itself stays as it
+# is). The test projects run one at a time, as they share the device stand-in.
+hosts=$(mktemp)
+printf '127.0.0.1 localhost\n127.0.1.1 %s\n' "$(hostname)" > "$hosts"
+unshare -m sh -c "mount --bind $hosts /etc/hosts && dotnet test Suite.slnx -m:1"

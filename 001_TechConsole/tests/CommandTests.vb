@@ -68,6 +68,23 @@ Public Class CommandTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' Needs this machine's name away from 127.0.0.1, as on a networked host (test.sh sees to it).
+    ''' </summary>
+    <Fact>
+    Public Sub Proxy_PingsTheServiceOrCannotConnect()
+        Dim service As Process = Process.Start(New ProcessStartInfo("mono", "Service.exe 8731 data.xml") With {
+            .WorkingDirectory = AppDomain.CurrentDomain.BaseDirectory, .UseShellExecute = False, .RedirectStandardOutput = True})
+        service.StandardOutput.ReadLine()
+        Using device As New Device()
+            Type("PROXY")
+            service.Kill()
+            service.WaitForExit()
+            Type("PROXY")
+            Assert.Equal({"Ping: Connection Successful", "Web Exception: Cannot Connect"}, device.Shown)
+        End Using
+    End Sub
+
     <Fact>
     Public Sub BackupThenRestore_MovesTheDatabaseAndBack()
         Lay(Backup, Nothing)
