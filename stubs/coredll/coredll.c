@@ -1,8 +1,12 @@
-/* Stand-in for Windows CE's coredll.dll: the system calls that the suite imports, doing their
- * work on this machine. Built by coredll.targets and shipped beside each exe as libcoredll.so,
- * libCoredll.so and libCoreDll.so, the names that the DllImport spellings look for.
- * A process handle is the process id. Device paths come with backslashes. */
+/* Stand-in for Windows CE's coredll.dll, and for the connection manager of its cellcore.dll: the
+ * system calls that the suite imports, doing their work on this machine. Built by coredll.targets
+ * and shipped beside each exe as libcoredll.so, libCoredll.so, libCoreDll.so (the names that the
+ * DllImport spellings look for) and libcellcore.so. A process handle is the process id. Device
+ * paths come with backslashes; what the device would sound or do to itself goes to its log. */
 #include <errno.h>
+#include <fcntl.h>
+#include <sys/file.h>
+#include <sys/utsname.h>
 #include <stdint.h>
 #include <stdio.h>
 #include <stdlib.h>
@@ -93,4 +97,90 @@ int CloseHandle(intptr_t handle) { return 1; }
 int GetLastError(void) { return errno; }
 
 /* No window of the device's is open here. */
-int FindWindow(const char *className, const char *windowName) { return 0; }
+intptr_t FindWindow(const char *className, const char *windowName) { return 0; }
+
+int SetForegroundWindow(intptr_t window) { return 1; }
+
+int SetWindowPos(intptr_t window, int after, int x, int y, int cx, int cy, int flags) { return 1; }
+
+void keybd_event(unsigned char key, unsigned char scan, int flags, int extra) { }
+
+static void device_log(const char *what, const char *detail)
+{
+    FILE *log = fopen("/var/log/device.log", "a");
+    if (log) {
+        fprintf(log, "%s %s\n", what, detail);
+        fclose(log);
+    }
+}
+
+int PlaySound(const char *sound, intptr_t module, int flags)
+{
+    device_log("PlaySound", sound);
+    return 1;
+}
+
+int KernelIoControl(int code, void *in, int inSize, void *out, int outSize, int *returned)
+{
+    char detail[16];
+    snprintf(detail, sizeof detail, "0x%x", code);
+    device_log("KernelIoControl", detail);
+    return 1;
+}
+
+/* A named mutex held across processes: a lock on a file named after it. A second creator of the
+ * name gets the handle with ERROR_ALREADY_EXISTS (183) as its last error. */
+intptr_t CreateMutex(void *attributes, int initialOwner, const char *name)
+{
+    char path[512];
+    int fd;
+    snprintf(path, sizeof path, "/tmp/coredll-mutex-%s", name);
+    fd = open(path, O_CREAT | O_RDWR, 0666);
+    if (fd < 0) return 0;
+    errno = flock(fd, LOCK_EX | LOCK_NB) == 0 ? 0 : 183;
+    return fd + 1;
+}
+
+int ReleaseMutex(intptr_t mutex) { return flock((int)mutex - 1, LOCK_UN) == 0; }
+
+/* SPI_GETOEMINFO (258): the device's model, here this machine's system and hardware names. */
+int SystemParametersInfo(int action, int size, char *info, int winIni)
+{
+    struct utsname machine;
+    if (action != 258 || uname(&machine) != 0) return 0;
+    snprintf(info, size, "%s %s", machine.sysname, machine.machine);
+    return 1;
+}
+
+/* A 20-byte id unique to this machine (its machine-id) and to the caller's application data. */
+int GetDeviceUniqueID(const unsigned char *appData, int appDataSize, int version, unsigned char *id, int *idSize)
+{
+    char machine[64] = {0};
+    uint64_t hash = 14695981039346656037ULL;
+    FILE *f = fopen("/etc/machine-id", "r");
+    if (!f || *idSize < 20) { if (f) fclose(f); return -1; }
+    fread(machine, 1, sizeof machine - 1, f);
+    fclose(f);
+    for (int i = 0; i < 20; i++) {
+        for (const char *c = machine; *c; c++) hash = (hash ^ (unsigned char)*c) * 1099511628211ULL;
+        for (int j = 0; j < appDataSize; j++) hash = (hash ^ appData[j]) * 1099511628211ULL;
+        id[i] = (unsigned char)(hash >> 56);
+    }
+    *idSize = 20;
+    return 0;
+}
+
+/* cellcore.dll's connection manager: every destination maps to one network, and the link to it is
+ * up (CONNMGR_STATUS_CONNECTED). */
+int ConnMgrMapURL(const char *url, unsigned char *network, int *index)
+{
+    memset(network, 0, 16);
+    return 0;
+}
+
+int ConnMgrEstablishConnectionSync(void *info, intptr_t *connection, int timeout, int *status)
+{
+    *connection = 1;
+    *status = 0x10;
+    return 0;
+}

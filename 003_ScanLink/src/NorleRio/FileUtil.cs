@@ -53,9 +53,9 @@ namespace NorleRio
 		// Returns application path.
 		public static string ApplicationPath()
 		{
-			// The path is lower-cased and cut after its last backslash. If there is no backslash,
-			// the result is empty and the file name is used as given.
-			string path = Assembly.GetExecutingAssembly().GetName().CodeBase.ToLower();
+			// The path is cut after its last backslash. If there is no backslash, the result is
+			// empty and the file name is used as given.
+			string path = new Uri(Assembly.GetExecutingAssembly().GetName().CodeBase).LocalPath.Replace('/', '\\');
 			int index = path.LastIndexOf(@"\");
 			if (index == -1)
 				path = "";

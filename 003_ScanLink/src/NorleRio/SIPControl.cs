@@ -5,6 +5,8 @@ using System.Windows.Forms;
 
 namespace NorleRio
 {
+	public delegate void ButtonClickEventHandler(object sender, ButtonClickEventArgs e);
+
 	public class ButtonClickEventArgs : EventArgs
 	{
 		private KeyButton button;

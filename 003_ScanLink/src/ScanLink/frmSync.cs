@@ -1425,11 +1425,11 @@ namespace ScanLink
                     scan.item = sql.fetch("tracknum");
 
                     // The shipper is taken from the item only when it is an 18-character number
-                    // that starts with "1Z" and passes Global.UPSCheckSum. In that case it is
+                    // that starts with "1Z" and passes Global.DALSALORCheckSum. In that case it is
                     // characters 2 to 7: "1Z" followed by "ABC123" and ten more characters gives
                     // "ABC123". Any other item is sent with "000000".
                     string shipper = "000000";
-                    if (scan.item.Length == 18 && scan.item.Substring(0, 2) == "1Z" && Global.UPSCheckSum(scan.item))
+                    if (scan.item.Length == 18 && scan.item.Substring(0, 2) == "1Z" && Global.DALSALORCheckSum(scan.item))
                     {
                         shipper = scan.item.Substring(2, 6);
                     }

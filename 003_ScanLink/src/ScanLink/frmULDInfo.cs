@@ -387,7 +387,7 @@ namespace ScanLink
                 this._txtLoad.Focus();
                 err = false;
             }
-            else if ((this._txtSeal.Text.Length != 11 || this._txtSeal.Text[0] != 'B') && (this._txtSeal.Text.Length != 12 || this._txtSeal.Text.Substring(0, 2) != "SC") || !Global.UPSCheckSum(this._txtSeal.Text, false))
+            else if ((this._txtSeal.Text.Length != 11 || this._txtSeal.Text[0] != 'B') && (this._txtSeal.Text.Length != 12 || this._txtSeal.Text.Substring(0, 2) != "SC") || !Global.DALSALORCheckSum(this._txtSeal.Text, false))
             {
                 Global.PlayAlarm(Global.SoundTypes.ERROR);
                 MessageBox.Show(ScanLink.Properties.Resources.msgSealError, ScanLink.Properties.Resources.msgInvalidEntry);
@@ -424,7 +424,7 @@ namespace ScanLink
                 }
                 
                 // reject short codes and codes that look like seals
-                if (this._txtULD.Text.Length < 5 || ((this._txtULD.Text.Length == 11 && this._txtULD.Text[0] == 'B') || (this._txtULD.Text.Length == 12 && this._txtULD.Text.Substring(0, 2) == "SC")) && Global.UPSCheckSum(this._txtULD.Text, false))
+                if (this._txtULD.Text.Length < 5 || ((this._txtULD.Text.Length == 11 && this._txtULD.Text[0] == 'B') || (this._txtULD.Text.Length == 12 && this._txtULD.Text.Substring(0, 2) == "SC")) && Global.DALSALORCheckSum(this._txtULD.Text, false))
                 {
                     Global.PlayAlarm(Global.SoundTypes.ERROR);
                     MessageBox.Show(ScanLink.Properties.Resources.msgInvalidFormat, ScanLink.Properties.Resources.msgInvalidEntry);

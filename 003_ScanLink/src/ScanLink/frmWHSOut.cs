@@ -196,8 +196,8 @@ namespace ScanLink
 			//Sanity check
 			txtTrackNo.Text = txtTrackNo.Text.ToUpper();
 			// Entry is accepted only if the checksum passes and the text is 18 characters or
-			// fewer. An empty entry falls to the error branch only if UPSCheckSum rejects it.
-			if((Global.UPSCheckSum(txtTrackNo.Text))  && txtTrackNo.Text.Length <= 18)	
+			// fewer. An empty entry falls to the error branch only if DALSALORCheckSum rejects it.
+			if((Global.DALSALORCheckSum(txtTrackNo.Text))  && txtTrackNo.Text.Length <= 18)	
 			{
                 Global.PlayAlarm(Global.SoundTypes.SUCCESS);
 

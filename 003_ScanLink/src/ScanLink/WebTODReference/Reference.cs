@@ -5,6 +5,29 @@ namespace ScanLink.WebTODReference {
     using System.Xml.Serialization;
     
     
+    /// <summary>
+    /// The TOD service's SOAP client: commissioning a device, and the updates of a commissioned one.
+    /// </summary>
+    [global::System.Diagnostics.DebuggerStepThroughAttribute()]
+    [global::System.ComponentModel.DesignerCategoryAttribute("code")]
+    [global::System.Web.Services.WebServiceBindingAttribute(Name="TODServiceSoap")]
+    public partial class TODService : global::System.Web.Services.Protocols.SoapHttpClientProtocol {
+
+        /// <remarks/>
+        [global::System.Web.Services.Protocols.SoapDocumentMethodAttribute("Commission", Use=global::System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle=global::System.Web.Services.Protocols.SoapParameterStyle.Bare)]
+        [return: global::System.Xml.Serialization.XmlElementAttribute("CommissionResponse", Namespace="http://upsapps.ups.com/tod/tod.xsd")]
+        public CommissionResponse Commission([global::System.Xml.Serialization.XmlElementAttribute(Namespace="http://upsapps.ups.com/tod/tod.xsd")] CommissionRequest CommissionRequest) {
+            return ((CommissionResponse)(this.Invoke("Commission", new object[] { CommissionRequest })[0]));
+        }
+
+        /// <remarks/>
+        [global::System.Web.Services.Protocols.SoapDocumentMethodAttribute("Update", Use=global::System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle=global::System.Web.Services.Protocols.SoapParameterStyle.Bare)]
+        [return: global::System.Xml.Serialization.XmlElementAttribute("UpdateResponse", Namespace="http://upsapps.ups.com/tod/tod.xsd")]
+        public UpdateResponse Update([global::System.Xml.Serialization.XmlElementAttribute(Namespace="http://upsapps.ups.com/tod/tod.xsd")] UpdateRequest UpdateRequest) {
+            return ((UpdateResponse)(this.Invoke("Update", new object[] { UpdateRequest })[0]));
+        }
+    }
+    
     /// <remarks/>
     [global::System.Xml.Serialization.XmlTypeAttribute(AnonymousType=true, Namespace="http://upsapps.ups.com/tod/tod.xsd")]
     [global::System.Diagnostics.DebuggerStepThroughAttribute()]
