@@ -5,7 +5,7 @@ set -euo pipefail
 cd "$(dirname "$0")"
 
 missing=""
-for package in mono-complete xvfb gcab; do
+for package in mono-complete xvfb matchbox-window-manager gcab; do
     dpkg -s "$package" >/dev/null 2>&1 || missing="$missing $package"
 done
 if [ -n "$missing" ]; then
@@ -15,11 +15,14 @@ fi
 
 sh stubs/device/setup.sh
 
+# A display with a window manager: the screens' Activated and Deactivate arm and stop the scanner.
 if [ -z "${DISPLAY:-}" ]; then
     Xvfb :97 -screen 0 1024x768x24 >/dev/null 2>&1 &
-    trap 'kill $!' EXIT
+    display=$!
     export DISPLAY=:97
     sleep 1
+    matchbox-window-manager -use_titlebar no >/dev/null 2>&1 &
+    trap 'kill $! $display' EXIT
 fi
 export MONO_IOMAP=all
 

@@ -32,7 +32,7 @@ namespace Symbol.Barcode
 
     public class Reader : IDisposable
     {
-        private readonly string file = ConfigurationManager.AppSettings["ScannerFile"];
+        private readonly string file = ConfigurationManager.OpenExeConfiguration(ConfigurationUserLevel.None).AppSettings.Settings["ScannerFile"].Value;
         private readonly Timer poll = new Timer { Interval = 200 };
         private bool armed;
         private ReaderData next;

@@ -283,7 +283,7 @@ namespace ScanLink
 
 		public static string GetRegistryParameter(string paramName)
 		{
-			RegistryKey key = Registry.LocalMachine.CreateSubKey("\\Software\\DALSALOR\\TundraSL");
+			RegistryKey key = Registry.LocalMachine.CreateSubKey("Software\\DALSALOR\\TundraSL");
 			string tmp = (string) key.GetValue(paramName, "");
 			key.Close();
 			return tmp;

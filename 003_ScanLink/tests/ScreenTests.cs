@@ -1,0 +1,272 @@
+using System;
+using System.Collections;
+using System.Diagnostics;
+using System.IO;
+using System.Linq;
+using System.Threading;
+using System.Windows.Forms;
+using Xunit;
+using static ScanLink.Tests.User;
+
+namespace ScanLink.Tests
+{
+    /// <summary>
+    /// ScanLink's screens driven as the handheld's user drives them, against the service, scanner
+    /// and device stand-ins.
+    /// </summary>
+    public class ScreenTests : IClassFixture<Suite>
+    {
+        const string Scanner = "/tmp/scanlink-tests-scanner.txt";
+        static readonly string[] Uploads = { "OpenUld: success", "AddToUld2: success", "RemFromUld2: success", "CloseUld: success", "DeleteUld: success" };
+        private readonly Suite suite;
+
+        public ScreenTests(Suite suite)
+        {
+            this.suite = suite;
+            File.WriteAllText(Scanner, "");
+            Global.SortKey = new Global.sortKey();
+            Global.SortKey.SortType = "DAY";
+        }
+
+        static void Text(Form f, string box, string text)
+        {
+            Field<TextBox>(f, box).Text = text;
+        }
+
+        static TabControl Tabs(Form f)
+        {
+            return f.Controls.OfType<TabControl>().Single();
+        }
+
+        static int Count(string rows)
+        {
+            SqlStmt s = new SqlStmt();
+            s.Execute("SELECT count(*) AS cnt FROM " + rows);
+            s.Read();
+            int count = s.fetchInt("cnt");
+            s.Close();
+            return count;
+        }
+
+        static void Synced()
+        {
+            WebReference.GetLoadPlansResponse reply = null;
+            string msg = "";
+            Assert.True(Global.WS_GetMovements(ref reply, ref msg));
+        }
+
+        int Mark()
+        {
+            lock (suite.Served)
+                return suite.Served.Count;
+        }
+
+        static string[] SyncNow()
+        {
+            string[] info = null;
+            using (User user = new User()
+                .On("frmSync", f => Click(f, "btnSync"))
+                .On("frmSync", f => { info = Field<ListBox>(f, "lstInfo").Items.Cast<string>().ToArray(); Click(f, "btnExit"); }))
+            {
+                new frmSync().ShowDialog();
+                Assert.True(user.Done);
+            }
+            return info;
+        }
+
+        [Fact]
+        public void Start_RunsOneInstanceOnly()
+        {
+            Process first = Process.Start("mono", "\"" + Suite.Folder + "CYNENIA.exe\"");
+            bool running = !first.WaitForExit(4000);
+            Process second = Process.Start("mono", "\"" + Suite.Folder + "CYNENIA.exe\"");
+            bool returned = second.WaitForExit(10000);
+            if (running)
+                first.Kill();
+            Assert.True(running);
+            Assert.True(returned);
+        }
+
+        [Fact]
+        public void Sort_OpensTheScreensUnderTheChosenSort()
+        {
+            Synced();
+            Global.BatchMode = false;
+            string chosen = null;
+            using (User user = new User()
+                .On("frmSort", f => { Field<ComboBox>(f, "cbxSortType").SelectedItem = "NIGHT"; Click(f, "btnWHSOut"); })
+                .On("frmWHSOut", f => { chosen = Global.SortKey.SortType + " " + Global.SortKey.SortDate.ToShortDateString(); Click(f, "btnExit"); })
+                .On("frmSort", f => Click(f, "btnExit")))
+            {
+                new frmSort().ShowDialog();
+                Assert.True(user.Done);
+            }
+            Assert.Equal("NIGHT " + DateTime.Today.ToShortDateString(), chosen);
+        }
+
+        [Fact]
+        public void About_SavesUserAndLocationButNotAnEmptyLocation()
+        {
+            using (User user = new User()
+                .On("frmAbout", f => { Text(f, "txtUserName", "casey"); Text(f, "txtLocation", " "); Click(f, "btnOk"); }).Box()
+                .On("frmAbout", f => { Text(f, "txtLocation", Suite.Location); Click(f, "btnOk"); }))
+            {
+                new frmAbout().ShowDialog();
+                Assert.Equal(new[] { "Invalid entry: Location must be entered." }, user.Boxes);
+            }
+            string saved = File.ReadAllText(Suite.Folder + "cynenia.exe.config");
+            Assert.Contains("key=\"UserName\" value=\"CASEY\"", saved);
+            Assert.Contains("key=\"Location\" value=\"LOC1\"", saved);
+        }
+
+        [Fact]
+        public void About_TestsTheConnectionAndShowsTheCommissionRefusal()
+        {
+            using (User user = new User()
+                .On("frmAbout", f => Click(f, "btnTestConn")).Box()
+                .On("frmAbout", f => { Tabs(f).SelectedIndex = 1; Click(f, "btnCommission"); }).Box()
+                .On("frmAbout", f => { Global.webService.Url = "http://localhost:8739/cynenia"; Click(f, "btnTestConn"); }).Box()
+                .On("frmAbout", f => Click(f, "btnCancel")))
+            {
+                try
+                {
+                    new frmAbout().ShowDialog();
+                }
+                finally
+                {
+                    Global.LoadConfig();
+                }
+                Assert.Equal(": Success.", user.Boxes[0]);
+                Assert.Equal(": Error! Commissioning is a licence check; this stand-in refuses every device", user.Boxes[1]);
+                Assert.StartsWith("Connection failure: Exception! ", user.Boxes[2]);
+            }
+            Assert.False(MyAppSettings.Default.Commissioned);
+        }
+
+        [Fact]
+        public void About_EditStaysLockedWithoutTheAdministratorPassword()
+        {
+            bool editable = true;
+            using (User user = new User()
+                .On("frmAbout", f => { Tabs(f).SelectedIndex = 1; Click(f, "btnEdit"); })
+                .On("frmAdminLogin", f => { Text(f, "txtPassword", "admin"); Click(f, "btnOk"); }).Box()
+                .On("frmAdminLogin", f => Click(f, "btnOk")).Box()
+                .On("frmAdminLogin", f => Click(f, "btnCancel"))
+                .On("frmAbout", f => { editable = Field<Button>(f, "btnEdit").Enabled; Click(f, "btnCancel"); }))
+            {
+                new frmAbout().ShowDialog();
+                Assert.Equal(new[] { "Invalid entry: Wrong password.", "Invalid entry: Wrong password." }, user.Boxes);
+            }
+            Assert.True(editable);
+        }
+
+        [Fact]
+        public void Keypop_TypesRubsOutAndLeavesTheBoxOnEsc()
+        {
+            string typed = null, kept = null;
+            using (User user = new User()
+                .On("frmAbout", f => Tap(Field<TextBox>(f, "txtUserName"), 1, 1))
+                .On("Form", f => Keys(f, "A", "B", "<", "C", "OK"))
+                .On("frmAbout", f => { typed = Field<TextBox>(f, "txtUserName").Text; Tap(Field<TextBox>(f, "txtUserName"), 1, 1); })
+                .On("Form", f => Keys(f, "X", "Esc"))
+                .On("frmAbout", f => { kept = Field<TextBox>(f, "txtUserName").Text; Click(f, "btnCancel"); }))
+            {
+                new frmAbout().ShowDialog();
+                Assert.True(user.Done);
+            }
+            Assert.Equal(MyAppSettings.Default.UserName + "AC", typed);
+            Assert.Equal(typed, kept);
+        }
+
+        [Fact]
+        public void Sync_DownloadsTheLoadPlansAndSortTypes()
+        {
+            Global.BatchMode = false;
+            string[] info = SyncNow();
+            Assert.Contains("Getting active movements/loads", info);
+            Assert.Equal("Done", info.Last());
+            Assert.Equal(new ArrayList { "DAY", "NIGHT" }, Global.GetSortTypes(DateTime.Today));
+            Assert.Equal(4, Count("mvmt"));
+        }
+
+        [Fact]
+        public void Online_OpensAContainerAndTheSenderDeliversItsParcels()
+        {
+            Synced();
+            Global.BatchMode = false;
+            int mark = Mark();
+            using (User user = new User()
+                .On("frmULDInfo", f => { Text(f, "_txtLoad", "LOAD1"); Text(f, "_txtSeal", "B1234567890"); Click(f, "_btnDone"); }).Box()
+                .On("frmULDInfo", f => { Text(f, "_txtSeal", "B1234567895"); Click(f, "_btnDone"); })
+                .On("frmScanULD", f => File.AppendAllText(Scanner, "1Z12345E6605272234\n"))
+                .On("frmScanULD", f => Field<ListBox>(f, "lstScans").Items.Count == 1)
+                .On("frmScanULD", f => Tap(Field<TextBox>(f, "txtTrackNo"), 1, 1))
+                .On("Form", f => Type(f, "1Z12345E0205271686"))
+                .On("frmScanULD", f => Field<ListBox>(f, "lstScans").Items.Count == 2)
+                .On("frmScanULD", f => Click(f, "btnExit")))
+            {
+                new frmULDInfo().ShowDialog();
+                Assert.True(user.Done);
+                Assert.Equal(new[] { "Invalid entry: The seal number is not valid." }, user.Boxes);
+            }
+            string[] served = suite.ServedSince(mark, "AddToUld2: success");
+            Assert.Equal("OpenUld: success", served[0]);
+            Assert.Contains("AddToUld2: success", served);
+            for (int i = 0; i < 50 && new FileInfo(Suite.Folder + "data.txt").Length > 0; i++)
+                Thread.Sleep(100);
+            Assert.Equal(0, new FileInfo(Suite.Folder + "data.txt").Length);
+        }
+
+        [Fact]
+        public void Batch_SavesContainersAndParcelsThatTheNextSyncSends()
+        {
+            Synced();
+            Global.BatchMode = true;
+            MyAppSettings.Default.DeleteULD = true;
+            using (User user = new User()
+                .On("frmULDInfo", f => { Text(f, "_txtLoad", "LOAD1"); Text(f, "_txtSeal", "B7654321019"); Click(f, "_btnDone"); })
+                .On("frmScanULD", f => { Text(f, "txtTrackNo", "1Z12345E0305271648"); Click(f, "btnAdd"); Field<NumericUpDown>(f, "nudPctFull").Value = 80; Click(f, "btnClose"); })
+                .On("frmULDInfo", f => { Text(f, "_txtLoad", "LOAD2"); Text(f, "_txtSeal", "B1111111117"); Click(f, "_btnDone"); })
+                .On("frmMovements", f => { Field<ListBox>(f, "lstMvmt").SelectedItem = "M201"; Click(f, "btnOk"); })
+                .On("frmScanULD", f => { Text(f, "txtTrackNo", "1Z999AA10123456784"); Click(f, "btnAdd"); Click(f, "btnDelete"); }))
+            {
+                new frmULDInfo().ShowDialog();
+                new frmULDInfo().ShowDialog();
+                Assert.True(user.Done);
+            }
+            SqlStmt s = new SqlStmt();
+            s.Execute("SELECT * FROM uld ORDER BY sealnum");
+            Assert.True(s.Read());
+            Assert.Equal("M201 True", s.fetch("mvmtnum") + " " + s.fetchBool("deleteuld"));
+            Assert.True(s.Read());
+            Assert.Equal("True 80", s.fetchBool("closeuld") + " " + s.fetchInt("prcFull"));
+            s.Close();
+            Assert.Equal(2, Count("pkgs"));
+
+            int mark = Mark();
+            SyncNow();
+            Assert.Equal(new[] { "OpenUld: success", "OpenUld: success", "RemFromUld2: success", "AddToUld2: success", "CloseUld: success", "DeleteUld: success" },
+                suite.ServedSince(mark, "DeleteUld: success").Where(line => Uploads.Contains(line)));
+            Assert.Equal(0, Count("uld WHERE srv=0") + Count("pkgs"));
+            Assert.False(Global.BatchMode);
+        }
+
+        [Fact]
+        public void WarehouseOut_SavesGoodNumbersRefusesBadOnesAndSyncSendsThem()
+        {
+            Global.BatchMode = false;
+            using (User user = new User()
+                .On("frmWHSOut", f => { Text(f, "txtTrackNo", "1Z12345E0205271686"); Click(f, "btnAdd"); Text(f, "txtTrackNo", "1Z12345E0205271680"); Click(f, "btnAdd"); }).Box()
+                .On("frmWHSOut", f => Click(f, "btnExit")))
+            {
+                new frmWHSOut().ShowDialog();
+                Assert.Equal(new[] { "Invalid entry: The number is not in a valid format." }, user.Boxes);
+            }
+            Assert.Equal(1, Count("rpkgs"));
+            int mark = Mark();
+            SyncNow();
+            Assert.Contains("WhseOutScan: success", suite.ServedSince(mark, "WhseOutScan: success"));
+            Assert.Equal(0, Count("rpkgs"));
+        }
+    }
+}
