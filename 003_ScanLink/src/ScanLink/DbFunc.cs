@@ -17,11 +17,12 @@ namespace ScanLink
 
 		private static SqlCeConnection backConnection = null;
 
-		private const string ConnectionString = "Data Source=" + Global.Const.DATA_DIR + "CYNENIA.sdf";
+		private const string DataFile = Global.Const.DATA_DIR + "CYNENIA.sdf";
+		private const string ConnectionString = "Data Source=" + DataFile;
 
 		public static void OpenDatabase()
 		{
-			bool missing = !File.Exists(Global.Const.DATA_DIR + "CYNENIA.sdf");
+			bool missing = !File.Exists(DataFile);
 			if (missing)
 				new SqlCeEngine(ConnectionString).CreateDatabase();
 			Global.connDb = new SqlCeConnection(ConnectionString);

@@ -4,9 +4,9 @@ using System.Data.SqlServerCe;
 namespace ScanLink
 {
 	/// <summary>
-	/// One statement at a time on the database: Execute runs a query (or any SQL, or a built command) whose rows Read
-	/// steps through and the fetch methods read; ExecuteNonQuery runs SQL or a built command. The
-	/// background thread's statements use their own connection.
+	/// One statement at a time on the database: Execute runs a query (or any SQL, or a built
+	/// command) whose rows Read steps through and the fetch methods read; ExecuteNonQuery runs SQL
+	/// or a built command. The background thread's statements use their own connection.
 	/// </summary>
 	internal class SqlStmt
 	{
