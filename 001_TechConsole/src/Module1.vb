@@ -199,8 +199,8 @@ Module Module1
             System.IO.File.Delete("\application\cynenia\cynenia.exe.config")
         End If
 
-        If System.IO.File.Exists("\Program files\tundra\cynenia.sdf") = True Then
-            System.IO.File.Delete("\Program files\tundra\cynenia.sdf")
+        If System.IO.File.Exists("\Program files\tundra\CYNENIA.sdf") = True Then
+            System.IO.File.Delete("\Program files\tundra\CYNENIA.sdf")
         End If
 
     End Sub
@@ -211,8 +211,8 @@ Module Module1
             System.IO.File.Delete("\application\tpd\tpd.exe.config")
         End If
 
-        If System.IO.File.Exists("\Program files\tundra\tpd.sdf") = True Then
-            System.IO.File.Delete("\Program files\tundra\tpd.sdf")
+        If System.IO.File.Exists("\Program files\tundra\TPD.sdf") = True Then
+            System.IO.File.Delete("\Program files\tundra\TPD.sdf")
         End If
 
     End Sub

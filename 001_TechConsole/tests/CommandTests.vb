@@ -124,12 +124,17 @@ Public Class CommandTests
     End Sub
 
     <Fact>
-    Public Sub WipeTpd_DeletesItsSettingsAndDatabase()
+    Public Sub Wipe_DeletesTheSettingsAndDatabaseThatTheApplicationsUse()
+        Lay("/Application/CYNENIA/cynenia.exe.config", "settings")
+        Lay(Database, "parcels")
         Lay("/Application/TPD/tpd.exe.config", "settings")
-        Lay("/Program Files/Tundra/tpd.sdf", "parcels")
+        Lay("/Program Files/Tundra/TPD.sdf", "parcels")
+        Type("WIPETSL")
         Type("WIPETPD")
+        Assert.False(File.Exists("/Application/CYNENIA/cynenia.exe.config"))
+        Assert.False(File.Exists(Database))
         Assert.False(File.Exists("/Application/TPD/tpd.exe.config"))
-        Assert.False(File.Exists("/Program Files/Tundra/tpd.sdf"))
+        Assert.False(File.Exists("/Program Files/Tundra/TPD.sdf"))
     End Sub
 
     <Fact>
@@ -138,6 +143,20 @@ Public Class CommandTests
             Type("MOBI")
             Assert.Equal({"/application/cemobi.exe", "/windows/startup/commloader.exe -connect"}, Array.ConvertAll(device.Programs(2), Function(l) l.Trim()))
         End Using
+    End Sub
+
+    <Fact>
+    Public Sub UnMobi_QuitsTheKioskAndDeletesIt()
+        Dim programs As String()
+        Using device As New Device()
+            Type("UNMOBI")
+            programs = device.Programs(7)
+        End Using
+        Dim kiosk As Exception = Record.Exception(Function() File.ReadAllText("/windows/mckiosk.exe"))
+        File.Copy("/windows/ctlpnl.exe", "/windows/MCKiosk.exe")
+        File.Copy("/windows/ctlpnl.exe", "/windows/startup/commloader.exe")
+        Assert.Contains("/windows/mckiosk.exe -quit", programs)
+        Assert.IsType(Of FileNotFoundException)(kiosk)
     End Sub
 
     <Fact>

@@ -16,8 +16,8 @@ namespace TundraUpdate.Tests
 
         public UpdateTests()
         {
-            if (Directory.Exists(Folder)) Directory.Delete(Folder, true);
-            Directory.CreateDirectory(Rcv);
+            foreach (string file in Directory.GetFiles(Folder, "*", SearchOption.AllDirectories))
+                File.Delete(file);
             foreach (string file in Directory.GetFiles(AppDomain.CurrentDomain.BaseDirectory))
                 if (Path.GetFileName(file).StartsWith("TundraUpdate.exe") || file.EndsWith(".so") || Path.GetFileName(file).StartsWith("System."))
                     File.Copy(file, Folder + Path.GetFileName(file));
