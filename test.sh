@@ -5,7 +5,7 @@ set -euo pipefail
 cd "$(dirname "$0")"
 
 missing=""
-for package in mono-complete xvfb matchbox-window-manager gcab; do
+for package in mono-complete xvfb matchbox-window-manager gcab xdotool; do
     dpkg -s "$package" >/dev/null 2>&1 || missing="$missing $package"
 done
 if [ -n "$missing" ]; then
@@ -22,7 +22,7 @@ if [ -z "${DISPLAY:-}" ]; then
     export DISPLAY=:97
     sleep 1
     matchbox-window-manager -use_titlebar no >/dev/null 2>&1 &
-    trap 'kill $! $display' EXIT
+    trap 'kill $! $display 2>/dev/null || true' EXIT
 fi
 export MONO_IOMAP=all
 

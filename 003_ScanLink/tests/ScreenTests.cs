@@ -1,10 +1,14 @@
 using System;
 using System.Collections;
+using System.Collections.Generic;
 using System.Diagnostics;
 using System.IO;
 using System.Linq;
+using System.Net;
+using System.Net.Sockets;
 using System.Threading;
 using System.Windows.Forms;
+using FileUtil = NorleRio.FileUtil;
 using Xunit;
 using static ScanLink.Tests.User;
 
@@ -55,6 +59,28 @@ namespace ScanLink.Tests
             Assert.True(Global.WS_GetMovements(ref reply, ref msg));
         }
 
+        // Containers open on the service stand-in, as frmULDInfo opens them online.
+        static void Open(params string[] seals)
+        {
+            foreach (string seal in seals)
+                Global.webService.OpenUld(new WebReference.OpenUldRequest { sealNumber = seal, sortDate = new WebReference.XmlDate { year = 2000, month = 1, day = 1 } });
+        }
+
+        // data.txt records as frmScanULD writes them online: item, seal and scan time.
+        static void Scanned(FileUtil data, params string[] itemsAndSeals)
+        {
+            for (int i = 0; i < itemsAndSeals.Length; i += 2)
+                data.Add(itemsAndSeals[i] + "\t" + itemsAndSeals[i + 1] + "\t" + DateTime.Now.ToString("yyyyMMddHHmmss"));
+            data.Close();
+        }
+
+        static void Xdo(string command)
+        {
+            Process xdo = Process.Start(new ProcessStartInfo("timeout", "30 xdotool " + command) { UseShellExecute = false });
+            xdo.WaitForExit();
+            Assert.Equal(0, xdo.ExitCode);
+        }
+
         int Mark()
         {
             lock (suite.Served)
@@ -101,7 +127,46 @@ namespace ScanLink.Tests
                 new frmSort().ShowDialog();
                 Assert.True(user.Done);
             }
+            Global.SendUld = new sendUld();
             Assert.Equal("NIGHT " + DateTime.Today.ToShortDateString(), chosen);
+        }
+
+        [Fact]
+        public void MainScreen_ShowsTheSendersStatusAndItsExitStopsTheSender()
+        {
+            Global.BatchMode = false;
+            Open("SEAL-C");
+            List<string> shown = new List<string>();
+            TcpListener silent = new TcpListener(IPAddress.Loopback, 0);
+            silent.Start();
+            string url = Global.webService.Url, silentUrl = "http://localhost:" + ((IPEndPoint)silent.LocalEndpoint).Port + "/cynenia";
+            Global.webService.Timeout = 2000;
+            using (User user = new User()
+                .On("frmSort", f =>
+                {
+                    StatusBar bar = Field<StatusBar>(f, "statusBar");
+                    bar.TextChanged += (s, e) => shown.Add(bar.Text);
+                    Global.webService.Url = silentUrl;
+                    Scanned(FileUtil.NewFileUtil("data.txt"), "1Z12345E0305271648", "SEAL-C");
+                })
+                .On("frmSort", f => shown.Contains("Retry in 30 seconds"))
+                .On("frmSort", f => { Global.webService.Url = url; Global.SendUld.NapTime = 0; })
+                .On("frmSort", f => shown.Contains("Success"))
+                .On("frmSort", f => { Global.webService.Url = silentUrl; Scanned(FileUtil.NewFileUtil("data.txt"), "1Z999AA10123456784", "SEAL-C"); })
+                .On("frmSort", f => shown.Last() == "Sending")
+                .On("frmSort", f => Click(f, "btnExit")))
+            {
+                new frmSort().ShowDialog();
+                Assert.True(user.Done);
+            }
+            silent.Stop();
+            Global.webService.Url = url;
+            Global.webService.Timeout = 100000;
+            int mark = Mark();
+            Global.SendUld = new sendUld();
+            Assert.Equal(new[] { "Sending", "Error sending", "Retry in 30 seconds" }, shown.Take(3));
+            Assert.Contains("Success", shown);
+            Assert.Contains("AddToUld2 SEAL-C 1Z999AA10123456784", suite.ServedSince(mark, "AddToUld2 SEAL-C 1Z999AA10123456784"));
         }
 
         [Fact]
@@ -215,6 +280,61 @@ namespace ScanLink.Tests
             for (int i = 0; i < 50 && new FileInfo(Suite.Folder + "data.txt").Length > 0; i++)
                 Thread.Sleep(100);
             Assert.Equal(0, new FileInfo(Suite.Folder + "data.txt").Length);
+        }
+
+        [Fact]
+        public void Sender_SendsEachParcelUnderItsOwnSeal()
+        {
+            Open("SEAL-A", "SEAL-B");
+            int mark = Mark();
+            Scanned(FileUtil.NewFileUtil("data.txt"), "1Z12345E0205271686", "SEAL-A", "1Z12345E6605272234", "SEAL-B", "1Z12345E0305271648", "SEAL-B");
+            Assert.Equal(new[] { "AddToUld2 SEAL-A 1Z12345E0205271686", "AddToUld2 SEAL-B 1Z12345E6605272234", "AddToUld2 SEAL-B 1Z12345E0305271648" },
+                suite.ServedSince(mark, "AddToUld2 SEAL-B 1Z12345E0305271648").Where(line => line.StartsWith("AddToUld2 ")));
+        }
+
+        /// <summary>
+        /// ScanLink and TundraUpdate installed in \Application\CYNENIA and driven on the display, with
+        /// a stand-in of their own (port 8733) that has an update cab. Commissioning stays refused:
+        /// the test writes Commissioned into the settings itself.
+        /// </summary>
+        [Fact]
+        public void Update_TundraUpdateInstallsTheCabAndStartsScanLinkAgain()
+        {
+            const string Device = "/Application/CYNENIA/";
+            foreach (string file in Directory.GetFiles(Device, "*", SearchOption.AllDirectories))
+                File.Delete(file);
+            foreach (string file in Directory.GetFiles(Suite.Folder).Where(f => !f.EndsWith("data.txt") && !f.EndsWith("cynenia.exe.config")))
+                File.Copy(file, Device + Path.GetFileName(file));
+            File.WriteAllText(Device + "cynenia.exe.config", "<configuration><appSettings><add key=\"Location\" value=\"LOC1\" />" +
+                "<add key=\"Commissioned\" value=\"True\" /><add key=\"URL\" value=\"http://localhost:8733/cynenia\" />" +
+                "<add key=\"TODurl\" value=\"http://localhost:8733/tod\" /></appSettings></configuration>");
+            string cabs = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "scanlink-update")).FullName;
+            File.WriteAllText(cabs + "/update.txt", "update");
+            Process.Start(new ProcessStartInfo("gcab", "-c CYNENIA.cab update.txt") { WorkingDirectory = cabs, UseShellExecute = false }).WaitForExit();
+            List<string> served = new List<string>();
+            Process service = Process.Start(new ProcessStartInfo("mono", "Service.exe 8733 data.xml " + cabs + "/CYNENIA.cab") { WorkingDirectory = Suite.Folder, UseShellExecute = false, RedirectStandardOutput = true });
+            service.OutputDataReceived += (s, e) => { lock (served) served.Add(e.Data); };
+            service.BeginOutputReadLine();
+            try
+            {
+                Process scanLink = Process.Start(new ProcessStartInfo("mono", "CYNENIA.exe") { WorkingDirectory = Device, UseShellExecute = false });
+                Xdo("search --sync --onlyvisible --name \"DALSALOR CYNENIA\" sleep 2 mousemove 120 220 click 1");
+                Xdo("search --sync --onlyvisible --name About sleep 2 mousemove 67 11 click 1 sleep 1 mousemove 168 203 click 1");
+                Assert.True(scanLink.WaitForExit(30000));
+                Xdo("search --sync --onlyvisible --name \"DALSALOR CYNENIA\"");
+                Assert.Equal("update", File.ReadAllText(Device + "update.txt"));
+                Assert.Empty(Directory.GetFiles(Device + "Rcv"));
+                // The new start finds its settings and data.txt: it sends to this stand-in.
+                Scanned(new FileUtil(Device + "data.txt", FileMode.Create), "1Z12345E0205271686", "SEAL-E");
+                for (int i = 0; i < 100 && !served.Contains("AddToUld2: refused, Unknown seal SEAL-E"); i++)
+                    Thread.Sleep(100);
+                Assert.Equal(new[] { "LocationCfg: success", "Update: success", "AddToUld2: refused, Unknown seal SEAL-E" }, served.Skip(1).Take(3));
+            }
+            finally
+            {
+                Process.Start("pkill", "-f CYNENIA.exe").WaitForExit();
+                service.Kill();
+            }
         }
 
         [Fact]

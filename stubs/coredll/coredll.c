@@ -28,25 +28,28 @@ static char *device_path(const char *path)
 }
 
 /* Starts the device program with its command line, split as Windows splits it (double quotes
- * group words); a program built for .NET runs under mono. */
+ * group words); a program built for .NET runs under mono, executable or not, as any .exe does on
+ * the device. */
 int CreateProcess(const char *imageName, const char *cmdLine, void *pa, void *ta, int inherit, int flags,
                   void *env, void *dir, void *si, struct ProcessInfo *pi)
 {
     char *image = device_path(imageName), *line = strdup(cmdLine ? cmdLine : ""), *argv[64], *c = line, *w;
     char magic[2] = {0};
-    int argc = 0;
+    int argc = 0, managed;
     FILE *f = fopen(image, "rb");
     pid_t pid;
 
-    if (!f || access(image, X_OK) != 0) {
-        if (f) fclose(f);
+    if (f) {
+        fread(magic, 1, 2, f);
+        fclose(f);
+    }
+    managed = magic[0] == 'M' && magic[1] == 'Z';
+    if (!f || (!managed && access(image, X_OK) != 0)) {
         free(image); free(line);
         errno = ENOENT;
         return 0;
     }
-    fread(magic, 1, 2, f);
-    fclose(f);
-    if (magic[0] == 'M' && magic[1] == 'Z')
+    if (managed)
         argv[argc++] = "mono";
     argv[argc++] = image;
     while (*c && argc < 63) {
@@ -129,13 +132,14 @@ int KernelIoControl(int code, void *in, int inSize, void *out, int outSize, int 
 }
 
 /* A named mutex held across processes: a lock on a file named after it. A second creator of the
- * name gets the handle with ERROR_ALREADY_EXISTS (183) as its last error. */
+ * name gets the handle with ERROR_ALREADY_EXISTS (183) as its last error. The programs that the
+ * holder starts do not inherit the lock. */
 intptr_t CreateMutex(void *attributes, int initialOwner, const char *name)
 {
     char path[512];
     int fd;
     snprintf(path, sizeof path, "/tmp/coredll-mutex-%s", name);
-    fd = open(path, O_CREAT | O_RDWR, 0666);
+    fd = open(path, O_CREAT | O_RDWR | O_CLOEXEC, 0666);
     if (fd < 0) return 0;
     errno = flock(fd, LOCK_EX | LOCK_NB) == 0 ? 0 : 183;
     return fd + 1;

@@ -1,7 +1,7 @@
 // Stand-in for the two SOAP services that the suite calls, the cynenia service and the TOD
 // (commissioning) service, on this machine: document/literal SOAP in the clients' XML namespaces,
 // each request answered from what earlier requests did and from a small data file.
-// Usage: mono Service.exe <port> <data file>
+// Usage: mono Service.exe <port> <data file> [update cab]
 using System;
 using System.Collections.Generic;
 using System.Linq;
@@ -20,11 +20,13 @@ class Service
     }
 
     static XElement data;
+    static string updateCab;
     static readonly Dictionary<string, Uld> ulds = new Dictionary<string, Uld>();
 
     static void Main(string[] args)
     {
         data = XElement.Load(args[1]);
+        updateCab = args.Length > 2 ? args[2] : null;
         HttpListener listener = new HttpListener();
         listener.Prefixes.Add("http://localhost:" + args[0] + "/");
         listener.Start();
@@ -94,8 +96,11 @@ class Service
                 if (!ulds.ContainsKey(seal))
                     return Refuse(reply, "Unknown seal " + seal);
                 foreach (XElement item in request.Elements(ns + "events").Select(e => e.Element(ns + "item")))
+                {
+                    Console.WriteLine(operation + " " + seal + " " + item.Value);
                     if (operation == "AddToUld2") ulds[seal].Items.Add(item.Value);
                     else ulds[seal].Items.Remove(item.Value);
+                }
                 if (operation == "CloseUld") ulds[seal].Closed = true;
                 if (operation == "DeleteUld") ulds.Remove(seal);
                 return null;
@@ -118,6 +123,10 @@ class Service
             case "LocationCfg":
                 reply.Add(data.Elements(data.Name.Namespace + "mapItems").Where(m => (string)m.Attribute("location") == location)
                     .Select(m => Renamed(new XElement(m.Name, m.Elements()), ns + "mapItems")));
+                return null;
+            case "Update":
+                if (updateCab != null)
+                    reply.Add(new XElement(ns + "update", Convert.ToBase64String(System.IO.File.ReadAllBytes(updateCab))));
                 return null;
             case "Commission":
                 reply.Add(new XElement(ns + "error", new XElement(ns + "reason", "Commissioning is a licence check; this stand-in refuses every device")));

@@ -56,6 +56,9 @@ namespace NorleRio
 			// The path is cut after its last backslash. If there is no backslash, the result is
 			// empty and the file name is used as given.
 			string path = new Uri(Assembly.GetExecutingAssembly().GetName().CodeBase).LocalPath.Replace('/', '\\');
+			// Started by its device path (as TundraUpdate starts it), Mono puts that path behind the
+			// folder that it was started from, after a doubled backslash.
+			path = path.Substring(path.LastIndexOf(@"\\") + 1);
 			int index = path.LastIndexOf(@"\");
 			if (index == -1)
 				path = "";

@@ -8,7 +8,8 @@ namespace ScanLink
     {
         /// <summary>
         /// The main entry point for the application: one instance at a time, the services and the
-        /// database opened, the background sender going while the main screen runs.
+        /// database opened, the background sender going while the main screen runs (its Exit stops
+        /// it).
         /// </summary>
         [MTAThread]
         static void Main()
@@ -26,8 +27,6 @@ namespace ScanLink
             Global.SendUld = new sendUld();
 
             Application.Run(new frmSort());
-
-            Global.SendUld.ShutDown();
         }
     }
 }

@@ -28,6 +28,12 @@ namespace ScanLink
         public int naptime;
         int napFlex;
         int napInbd;
+
+        public Worker()
+        {
+            _eventHandler = new EventHandler(UpdateStatus);
+        }
+
         public void DoWork()
         {
             bool retryActive = false;
@@ -57,7 +63,7 @@ namespace ScanLink
                     if ((int)retryDataTime.TotalSeconds != lastSecond)
                     {
                         lastSecond = (int)retryDataTime.TotalSeconds;
-                        statusMessage = "Retry in " + (naptime / 1000 - (int)retryDataTime.TotalSeconds).ToString() + " seconds";
+                        MyStatusUpdate("Retry in " + (naptime / 1000 - (int)retryDataTime.TotalSeconds).ToString() + " seconds");
                     }
                     // While a retry is pending, nothing is sent until naptime milliseconds have
                     // passed since the failure.
@@ -89,12 +95,12 @@ namespace ScanLink
                                                     Global.atoi(values[2].Substring(10,2)),
                                                     Global.atoi(values[2].Substring(12,2)));
                         ud.offset = offset;
-                        uldList.Add(ud);
                         if (sealNumber == "") sealNumber = values[1];
-                        // The record that breaks the loop on a new seal is already in the list, so
-                        // a batch can carry one item from the next seal under the first seal
-                        // number.
-                        if ((sealNumber != values[1]) || (uldList.Count == 50)) break;
+                        // A record of the next seal ends the batch and stays in data.txt for the
+                        // next pass, so each batch holds the records of one seal only.
+                        if (sealNumber != values[1]) break;
+                        uldList.Add(ud);
+                        if (uldList.Count == 50) break;
                     }
                     fileReader.Close();
                     if (uldList.Count > 0)
@@ -160,8 +166,9 @@ namespace ScanLink
 
             if (_parent != null)
             {
-                // Invoke blocks until the UI thread runs the handler.
-                _parent.Invoke(_eventHandler);
+                // BeginInvoke does not wait for the UI thread, which may itself be waiting in
+                // ShutDown for this thread to end.
+                _parent.BeginInvoke(_eventHandler);
             }
         }
         #region sending methods
@@ -172,7 +179,7 @@ namespace ScanLink
         /// </summary>
         private bool SendBatch(ArrayList list, string SealNum)
         {
-            statusMessage = "Sending";
+            MyStatusUpdate("Sending");
             _allSent = false;
 
             bool hadError = false;
@@ -239,11 +246,11 @@ namespace ScanLink
 
             if (hadError)
             {
-                statusMessage = "Error sending";
+                MyStatusUpdate("Error sending");
             }
             else
             {
-                statusMessage = "Success";
+                MyStatusUpdate("Success");
             }
 
             return hadError;

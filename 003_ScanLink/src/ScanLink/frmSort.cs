@@ -7,7 +7,8 @@ namespace ScanLink
 	/// <summary>
 	/// The main screen: picks the sort type and sort date that the scanning screens work under
 	/// (Global.SortKey) and opens them. As the main screen it also opens Sync and About; in batch
-	/// mode (Sync's Next) it is Sync's, and Exit goes back there.
+	/// mode (Sync's Next) it is Sync's, and Exit goes back there. Its status bar shows the background
+	/// sender's status.
 	/// </summary>
 	public class frmSort : System.Windows.Forms.Form
 	{
@@ -21,6 +22,7 @@ namespace ScanLink
 		private Button btnSync;
 		private Button btnAbout;
 		private Button btnExit;
+		private StatusBar statusBar;
 
 		public frmSort()
 		{
@@ -39,6 +41,7 @@ namespace ScanLink
 			this.btnSync = new Button();
 			this.btnAbout = new Button();
 			this.btnExit = new Button();
+			this.statusBar = new StatusBar();
 			this.SuspendLayout();
 			this.lblTitle.Bounds = new Rectangle(5, 5, 230, 20);
 			this.lblTitle.Text = "Sort";
@@ -62,13 +65,13 @@ namespace ScanLink
 			this.btnAbout.Bounds = new Rectangle(5, 205, 230, 30);
 			this.btnAbout.Text = "About";
 			this.btnAbout.Click += new EventHandler(this.btnAbout_Click);
-			this.btnExit.Bounds = new Rectangle(165, 270, 70, 30);
+			this.btnExit.Bounds = new Rectangle(165, 265, 70, 30);
 			this.btnExit.Text = "Exit";
 			this.btnExit.Click += new EventHandler(this.btnExit_Click);
 			this.ClientSize = new Size(240, 320);
 			this.ControlBox = false;
 			this.Controls.AddRange(new Control[] { this.lblTitle, this.lblSortType, this.cbxSortType, this.lblSortDate,
-				this.dtpSortDate, this.btnULD, this.btnWHSOut, this.btnSync, this.btnAbout, this.btnExit });
+				this.dtpSortDate, this.btnULD, this.btnWHSOut, this.btnSync, this.btnAbout, this.btnExit, this.statusBar });
 			this.Text = "DALSALOR CYNENIA";
 			this.Load += new EventHandler(this.frmSort_Load);
 			this.ResumeLayout(false);
@@ -81,6 +84,7 @@ namespace ScanLink
 			btnAbout.Visible = !Global.BatchMode;
 			dtpSortDate.Value = DateTime.Today;
 			LoadSortTypes();
+			Global.SendUld.SetStatus(this, statusBar);
 		}
 
 		private void LoadSortTypes()
@@ -109,7 +113,12 @@ namespace ScanLink
 		{
 			frm.ShowDialog();
 			frm.Dispose();
-			Global.FormBringToFront(this);
+			// An update's Application.Exit closes this screen too, but under Mono only the dialog's
+			// loop ends with it and the main loop waits on, so the program ends here.
+			if (IsDisposed)
+				Environment.Exit(0);
+			else
+				Global.FormBringToFront(this);
 		}
 
 		private void btnULD_Click(object sender, EventArgs e)
@@ -128,6 +137,8 @@ namespace ScanLink
 		{
 			Open(new frmSync());
 			LoadSortTypes();
+			// Sync's Exit starts a new sender.
+			Global.SendUld.SetStatus(this, statusBar);
 		}
 
 		private void btnAbout_Click(object sender, EventArgs e)
@@ -137,6 +148,9 @@ namespace ScanLink
 
 		private void btnExit_Click(object sender, EventArgs e)
 		{
+			// The sender stops while this screen, which it updates, is still up (in batch mode
+			// Sync has stopped it already).
+			Global.SendUld.ShutDown();
 			Close();
 		}
 	}
