@@ -312,9 +312,7 @@ namespace ScanLink.Tests
             File.WriteAllText(cabs + "/update.txt", "update");
             Process.Start(new ProcessStartInfo("gcab", "-c CYNENIA.cab update.txt") { WorkingDirectory = cabs, UseShellExecute = false }).WaitForExit();
             List<string> served = new List<string>();
-            Process service = Process.Start(new ProcessStartInfo("mono", "Service.exe 8733 data.xml " + cabs + "/CYNENIA.cab") { WorkingDirectory = Suite.Folder, UseShellExecute = false, RedirectStandardOutput = true });
-            service.OutputDataReceived += (s, e) => { lock (served) served.Add(e.Data); };
-            service.BeginOutputReadLine();
+            Process service = Suite.Serve("8733 data.xml " + cabs + "/CYNENIA.cab", served);
             try
             {
                 Process scanLink = Process.Start(new ProcessStartInfo("mono", "CYNENIA.exe") { WorkingDirectory = Device, UseShellExecute = false });
@@ -326,9 +324,8 @@ namespace ScanLink.Tests
                 Assert.Empty(Directory.GetFiles(Device + "Rcv"));
                 // The new start finds its settings and data.txt: it sends to this stand-in.
                 Scanned(new FileUtil(Device + "data.txt", FileMode.Create), "1Z12345E0205271686", "SEAL-E");
-                for (int i = 0; i < 100 && !served.Contains("AddToUld2: refused, Unknown seal SEAL-E"); i++)
-                    Thread.Sleep(100);
-                Assert.Equal(new[] { "LocationCfg: success", "Update: success", "AddToUld2: refused, Unknown seal SEAL-E" }, served.Skip(1).Take(3));
+                Assert.Equal(new[] { "LocationCfg: success", "Update: success", "AddToUld2: refused, Unknown seal SEAL-E" },
+                    Suite.ServedSince(served, 1, "AddToUld2: refused, Unknown seal SEAL-E").Take(3));
             }
             finally
             {

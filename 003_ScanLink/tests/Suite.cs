@@ -24,10 +24,7 @@ namespace ScanLink.Tests
             File.Delete("/Program Files/Tundra/CYNENIA.sdf");
             File.Delete(Folder + "data.txt");
             File.Delete(Folder + "cynenia.exe.config");
-            service = Process.Start(new ProcessStartInfo("mono", "Service.exe 8732 data.xml") { WorkingDirectory = Folder, UseShellExecute = false, RedirectStandardOutput = true });
-            service.OutputDataReceived += (s, e) => { lock (Served) Served.Add(e.Data); };
-            service.BeginOutputReadLine();
-            ServedSince(0, "Serving on port 8732");
+            service = Serve("8732 data.xml", Served);
 
             MyAppSettings.Default.URL = "http://localhost:8732/cynenia";
             MyAppSettings.Default.TODurl = "http://localhost:8732/tod";
@@ -43,18 +40,34 @@ namespace ScanLink.Tests
             Global.SendUld = new sendUld();
         }
 
+        // A service stand-in started on the port and data that its arguments name, its lines landing in
+        // served.
+        public static Process Serve(string arguments, List<string> served)
+        {
+            Process service = Process.Start(new ProcessStartInfo("mono", "Service.exe " + arguments) { WorkingDirectory = Folder, UseShellExecute = false, RedirectStandardOutput = true });
+            service.OutputDataReceived += (s, e) => { lock (served) served.Add(e.Data); };
+            service.BeginOutputReadLine();
+            ServedSince(served, 0, "Serving on port " + arguments.Split(' ')[0]);
+            return service;
+        }
+
         // The stand-in's lines since the mark, waiting a little for the expected line.
-        public string[] ServedSince(int mark, string expected)
+        public static string[] ServedSince(List<string> served, int mark, string expected)
         {
             for (int i = 0; i < 100; i++)
             {
-                lock (Served)
-                    if (Served.Skip(mark).Contains(expected))
+                lock (served)
+                    if (served.Skip(mark).Contains(expected))
                         break;
                 Thread.Sleep(100);
             }
-            lock (Served)
-                return Served.Skip(mark).ToArray();
+            lock (served)
+                return served.Skip(mark).ToArray();
+        }
+
+        public string[] ServedSince(int mark, string expected)
+        {
+            return ServedSince(Served, mark, expected);
         }
 
         public void Dispose()
