@@ -82,7 +82,9 @@ namespace TundraUpdate
 
             Application.DoEvents();
 
-            string[] CabFiles = System.IO.Directory.GetFiles(string.Format("{0}\\Rcv",Process.ApplicationPath()), "*.cab");
+            string[] CabFiles = new string[0];
+            if (System.IO.Directory.Exists(string.Format("{0}\\Rcv", Process.ApplicationPath())))
+                CabFiles = System.IO.Directory.GetFiles(string.Format("{0}\\Rcv",Process.ApplicationPath()), "*.cab");
 
             foreach (string FullFileName in CabFiles)
             {

@@ -52,6 +52,18 @@ namespace TundraUpdate.Tests
             Assert.Equal("tpd.txt", File.ReadAllText(Folder + "tpd.txt"));
             Assert.Equal("second.txt", File.ReadAllText(Folder + "second.txt"));
             Assert.Empty(Directory.GetFiles(Rcv));
+
+            // With no receive folder, as when nothing was delivered, the application still starts.
+            Directory.Delete(Rcv);
+            File.Delete(Folder + "started");
+            try
+            {
+                Update();
+            }
+            finally
+            {
+                Directory.CreateDirectory(Rcv);
+            }
         }
 
         [Fact]
