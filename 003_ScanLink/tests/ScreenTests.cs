@@ -6,7 +6,9 @@ using System.IO;
 using System.Linq;
 using System.Net;
 using System.Net.Sockets;
+using System.Text;
 using System.Threading;
+using System.Threading.Tasks;
 using System.Windows.Forms;
 using FileUtil = NorleRio.FileUtil;
 using Xunit;
@@ -87,17 +89,62 @@ namespace ScanLink.Tests
                 return suite.Served.Count;
         }
 
-        static string[] SyncNow()
+        // Syncs on the Sync screen, first doing what before does once the screen has stopped the
+        // sender, and exits it; with unsent scans left, Exit asks first.
+        static string[] SyncNow(Action before = null, bool unsent = false)
         {
             string[] info = null;
-            using (User user = new User()
-                .On("frmSync", f => Click(f, "btnSync"))
-                .On("frmSync", f => { info = Field<ListBox>(f, "lstInfo").Items.Cast<string>().ToArray(); Click(f, "btnExit"); }))
+            User user = new User()
+                .On("frmSync", f => { if (before != null) before(); Click(f, "btnSync"); })
+                .On("frmSync", f => { info = Field<ListBox>(f, "lstInfo").Items.Cast<string>().ToArray(); Click(f, "btnExit"); });
+            using (unsent ? user.Box() : user)
             {
                 new frmSync().ShowDialog();
                 Assert.True(user.Done);
+                Assert.Equal(unsent ? new[] { "Confirm: Some scans have not been sent. Exit without a sync?" } : new string[0], user.Boxes);
             }
             return info;
+        }
+
+        // A link to the service stand-in that loses the first try of each call named, as a dropped
+        // connection does; gives its URL.
+        static string Flaky(params string[] calls)
+        {
+            TcpListener link = new TcpListener(IPAddress.Loopback, 0);
+            link.Start();
+            List<string> lost = new List<string>();
+            Task.Run(() =>
+            {
+                while (true)
+                {
+                    TcpClient client = link.AcceptTcpClient(), service = new TcpClient("localhost", 8732);
+                    Task.Run(() => Relay(service, client, text => false));
+                    Task.Run(() => Relay(client, service, text =>
+                    {
+                        string call = calls.FirstOrDefault(c => text.Contains("/" + c + "\"") && !lost.Contains(c));
+                        if (call != null)
+                            lost.Add(call);
+                        return call != null;
+                    }));
+                }
+            });
+            return "http://localhost:" + ((IPEndPoint)link.LocalEndpoint).Port + "/cynenia";
+        }
+
+        // Copies one way until an end closes or lose says the bytes are lost, then closes both ends.
+        static void Relay(TcpClient from, TcpClient to, Func<string, bool> lose)
+        {
+            byte[] buffer = new byte[65536];
+            try
+            {
+                for (int n; (n = from.GetStream().Read(buffer, 0, buffer.Length)) > 0 && !lose(Encoding.ASCII.GetString(buffer, 0, n));)
+                    to.GetStream().Write(buffer, 0, n);
+            }
+            catch (IOException)
+            {
+            }
+            from.Close();
+            to.Close();
         }
 
         [Fact]
@@ -244,10 +291,14 @@ namespace ScanLink.Tests
         }
 
         [Fact]
-        public void Sync_DownloadsTheLoadPlansAndSortTypes()
+        public void Sync_SendsPendingScansUnderTheirSealsAndDownloadsTheLoadPlans()
         {
             Global.BatchMode = false;
-            string[] info = SyncNow();
+            Open("SEAL-D", "SEAL-F");
+            int mark = Mark();
+            string[] info = SyncNow(() => Scanned(FileUtil.NewFileUtil("data.txt"), "1Z12345E0205271686", "SEAL-D", "1Z12345E6605272234", "SEAL-F", "1Z12345E0305271648", "SEAL-F"));
+            Assert.Equal(new[] { "AddToUld2 SEAL-D 1Z12345E0205271686", "AddToUld2 SEAL-F 1Z12345E6605272234", "AddToUld2 SEAL-F 1Z12345E0305271648" },
+                suite.ServedSince(mark, "AddToUld2 SEAL-F 1Z12345E0305271648").Where(line => line.StartsWith("AddToUld2 ")));
             Assert.Contains("Getting active movements/loads", info);
             Assert.Equal("Done", info.Last());
             Assert.Equal(new ArrayList { "DAY", "NIGHT" }, Global.GetSortTypes(DateTime.Today));
@@ -261,7 +312,8 @@ namespace ScanLink.Tests
             Global.BatchMode = false;
             int mark = Mark();
             using (User user = new User()
-                .On("frmULDInfo", f => { Text(f, "_txtLoad", "LOAD1"); Text(f, "_txtSeal", "B1234567890"); Click(f, "_btnDone"); }).Box()
+                .On("frmULDInfo", f => { Text(f, "_txtLoad", "LOAD1"); Field<TextBox>(f, "_txtULD").Focus(); File.AppendAllText(Scanner, "CONT1\n"); }).Box()
+                .On("frmULDInfo", f => { Text(f, "_txtSeal", "B1234567890"); Click(f, "_btnDone"); }).Box()
                 .On("frmULDInfo", f => { Text(f, "_txtSeal", "B1234567895"); Click(f, "_btnDone"); })
                 .On("frmScanULD", f => File.AppendAllText(Scanner, "1Z12345E6605272234\n"))
                 .On("frmScanULD", f => Field<ListBox>(f, "lstScans").Items.Count == 1)
@@ -272,7 +324,7 @@ namespace ScanLink.Tests
             {
                 new frmULDInfo().ShowDialog();
                 Assert.True(user.Done);
-                Assert.Equal(new[] { "Invalid entry: The seal number is not valid." }, user.Boxes);
+                Assert.Equal(new[] { "Invalid entry: The seal number is not valid.", "Invalid entry: The seal number is not valid." }, user.Boxes);
             }
             string[] served = suite.ServedSince(mark, "AddToUld2: success");
             Assert.Equal("OpenUld: success", served[0]);
@@ -290,6 +342,17 @@ namespace ScanLink.Tests
             Scanned(FileUtil.NewFileUtil("data.txt"), "1Z12345E0205271686", "SEAL-A", "1Z12345E6605272234", "SEAL-B", "1Z12345E0305271648", "SEAL-B");
             Assert.Equal(new[] { "AddToUld2 SEAL-A 1Z12345E0205271686", "AddToUld2 SEAL-B 1Z12345E6605272234", "AddToUld2 SEAL-B 1Z12345E0305271648" },
                 suite.ServedSince(mark, "AddToUld2 SEAL-B 1Z12345E0305271648").Where(line => line.StartsWith("AddToUld2 ")));
+
+            // A refused batch waits out the retry pause before it is sent again.
+            mark = Mark();
+            Scanned(FileUtil.NewFileUtil("data.txt"), "1Z12345E0205271686", "SEAL-G");
+            suite.ServedSince(mark, "AddToUld2: refused, Unknown seal SEAL-G");
+            Thread.Sleep(1000);
+            Assert.StartsWith("Retry in ", Global.SendUld.StatusMsg);
+            Assert.Single(suite.ServedSince(mark, "AddToUld2: refused, Unknown seal SEAL-G"), line => line.StartsWith("AddToUld2: "));
+            Open("SEAL-G");
+            Global.SendUld.NapTime = 0;
+            Assert.Contains("AddToUld2 SEAL-G 1Z12345E0205271686", suite.ServedSince(mark, "AddToUld2 SEAL-G 1Z12345E0205271686"));
         }
 
         /// <summary>
@@ -361,7 +424,18 @@ namespace ScanLink.Tests
             Assert.Equal(2, Count("pkgs"));
 
             int mark = Mark();
-            SyncNow();
+            string url = Global.webService.Url;
+            // The first tries of RemFromUld2 and AddToUld2 are lost; each is sent again and the sync
+            // goes on.
+            Global.webService.Url = Flaky("RemFromUld2", "AddToUld2");
+            try
+            {
+                SyncNow();
+            }
+            finally
+            {
+                Global.webService.Url = url;
+            }
             Assert.Equal(new[] { "OpenUld: success", "OpenUld: success", "RemFromUld2: success", "AddToUld2: success", "CloseUld: success", "DeleteUld: success" },
                 suite.ServedSince(mark, "DeleteUld: success").Where(line => Uploads.Contains(line)));
             Assert.Equal(0, Count("uld WHERE srv=0") + Count("pkgs"));
@@ -380,10 +454,25 @@ namespace ScanLink.Tests
                 Assert.Equal(new[] { "Invalid entry: The number is not in a valid format." }, user.Boxes);
             }
             Assert.Equal(1, Count("rpkgs"));
+            // A batch scan that the service refuses stays pending after the warehouse out scans go.
+            NorleRio.SqlHelper insert = new NorleRio.SqlHelper();
+            insert.Add("tracknum", "1Z12345E6605272234");
+            insert.Add("uldnum", "SEAL-H");
+            insert.Add("sealnum", "SEAL-H");
+            insert.Add("addp", true);
+            insert.Add("remp", false);
+            insert.Add("eventtime", DateTime.Now);
+            SqlStmt pkg = new SqlStmt();
+            pkg.ExecuteNonQuery(insert.BuildInsert("INSERT INTO pkgs"));
+            pkg.Close();
             int mark = Mark();
-            SyncNow();
+            SyncNow(null, true);
             Assert.Contains("WhseOutScan: success", suite.ServedSince(mark, "WhseOutScan: success"));
             Assert.Equal(0, Count("rpkgs"));
+            Assert.True(Global.PendingPkgs);
+            Open("SEAL-H");
+            SyncNow();
+            Assert.Equal(0, Count("pkgs"));
         }
     }
 }

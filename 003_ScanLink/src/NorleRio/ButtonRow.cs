@@ -78,9 +78,7 @@ namespace NorleRio
 			get { return space;}
 			set 
 			{
-				// The raw value is compared with the already scaled field, so an unchanged value
-				// can still trigger a rebuild if scaling is not one-to-one.
-				if(space != value)
+				if(space != SIPControl.XFactor(value))
 				{
 					space = SIPControl.XFactor(value);
 					buttons.Clear();

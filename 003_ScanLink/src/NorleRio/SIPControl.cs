@@ -212,6 +212,8 @@ namespace NorleRio
 		protected override void OnResize(EventArgs e)
 		{
 			if(Width > 0 && Height > 0){
+				if(gxOff != null) gxOff.Dispose();
+				if(bmpOff != null) bmpOff.Dispose();
 				bmpOff = new Bitmap(Width, Height);
 				gxOff = Graphics.FromImage(bmpOff);
 			}

@@ -665,8 +665,8 @@ namespace ScanLink
 					ctx.Add("srv", true);
 					ctx.Add("closeuld", false);
 					DateTime eventDate = System.DateTime.Now;
-					DateTime dtEvent = new DateTime(eventDate.Year, System.DateTime.Now.Month, System.DateTime.Now.Day,
-						System.DateTime.Now.Hour, System.DateTime.Now.Minute, System.DateTime.Now.Second);
+					DateTime dtEvent = new DateTime(eventDate.Year, eventDate.Month, eventDate.Day,
+						eventDate.Hour, eventDate.Minute, eventDate.Second);
 					ctx.Add("eventtime", dtEvent);
 					ctx.Add("deleteuld", false);
 					s.ExecuteNonQuery(ctx.BuildInsert("INSERT INTO uld"));
@@ -715,8 +715,8 @@ namespace ScanLink
 					ctx.Add("closeuld", closeFlag);
 					ctx.Add("prcFull", prcFull);
 					DateTime eventDate = System.DateTime.Now;
-					DateTime dtEvent = new DateTime(eventDate.Year, System.DateTime.Now.Month, System.DateTime.Now.Day,
-						System.DateTime.Now.Hour, System.DateTime.Now.Minute, System.DateTime.Now.Second);
+					DateTime dtEvent = new DateTime(eventDate.Year, eventDate.Month, eventDate.Day,
+						eventDate.Hour, eventDate.Minute, eventDate.Second);
 					ctx.Add("eventtime", dtEvent);
 					ctx.Add("deleteuld", false);
 					s.ExecuteNonQuery(ctx.BuildInsert("INSERT INTO uld"));
@@ -824,6 +824,8 @@ namespace ScanLink
 				lasttrack = s.fetch("tracknum");
 				remFlag = s.fetchBool("remp");
 			}
+			if((lasttrack != "") && !remFlag)
+				retval++;
 			s.Close();
 			if(retval < 0)
 				retval = 0;
@@ -1858,6 +1860,8 @@ namespace ScanLink
 						}
 						catch(Exception) 
 						{
+							if(fs != null)
+								fs.Close();
 							OK = false;
 						}
 						if(OK)

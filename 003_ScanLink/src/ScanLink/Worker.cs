@@ -222,8 +222,8 @@ namespace ScanLink
 
             if (addResp != null)
             {
-                // A reply with success false is not reported as an error and deletes nothing, so
-                // the same records are sent again on the next pass without a pause.
+                // A reply with success false deletes nothing and is reported as an error, so the
+                // same records are sent again after the retry pause.
                 if (addResp.success)
                 {
                     int erase_count = 0;
@@ -237,6 +237,10 @@ namespace ScanLink
                     }
                     fileReadWriter.Truncate();
                     fileReadWriter.Close();
+                }
+                else
+                {
+                    hadError = true;
                 }
             }
             else

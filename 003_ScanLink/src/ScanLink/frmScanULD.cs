@@ -175,7 +175,8 @@ namespace ScanLink
 
 		private void SavePkg(string trackNo)
 		{
-			DateTime et = new DateTime(DateTime.Now.Year, DateTime.Now.Month, DateTime.Now.Day, DateTime.Now.Hour, DateTime.Now.Minute, DateTime.Now.Second);
+			DateTime now = DateTime.Now;
+			DateTime et = new DateTime(now.Year, now.Month, now.Day, now.Hour, now.Minute, now.Second);
 			if (Global.BatchMode)
 			{
 				NorleRio.SqlHelper insert = new NorleRio.SqlHelper();

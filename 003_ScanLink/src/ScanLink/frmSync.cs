@@ -394,19 +394,19 @@ namespace ScanLink
                         uld2.EventTime = new DateTime(Global.atoi(str[2].Substring(0, 4)), Global.atoi(str[2].Substring(4, 2)), Global.atoi(str[2].Substring(6, 2)), Global.atoi(str[2].Substring(8, 2)), Global.atoi(str[2].Substring(10, 2)), Global.atoi(str[2].Substring(12, 2)));
                         uld2.offset = offset;
 
-                        list.Add(uld2);
-
                         if (lastStype == "")
                         {
                             lastStype = str[1];
                         }
 
-                        // A batch ends after 50 lines, or when the sort type changes from the one
-                        // on the first line.
-                        if (lastStype != str[1] || counter == 50)
+                        // A batch ends after 50 lines, or before the first line whose sort type
+                        // differs from the one on the first line; that line waits for the next pass.
+                        if (lastStype != str[1] || counter > 50)
                         {
                             break;
                         }
+
+                        list.Add(uld2);
                     }
 
                     fu.Close();
@@ -448,8 +448,8 @@ namespace ScanLink
                 UpdateInfo("Sending Batch scans");
                 msg = "";
 
-                // Each Send*Pkgs stage below writes its own result into Global.PendingPkgs and
-                // error, so the value left after these stages comes from the last stage that ran.
+                // Each Send*Pkgs stage below writes its own result into error, and a failed stage
+                // leaves Global.PendingPkgs set for the stages after it.
                 error = (SendBatchPkgs(ref msg) ? false : true);
 
                 Global.PendingPkgs = error;
@@ -468,7 +468,7 @@ namespace ScanLink
 
                 error = (SendWhsPkgs(ref msg) ? false : true);
 
-                Global.PendingPkgs = error;
+                Global.PendingPkgs |= error;
 
                 if (msg.Length > 0)
                 {
@@ -484,7 +484,7 @@ namespace ScanLink
 
                 error = (SendInbPkgs(ref msg) ? false : true);
 
-                Global.PendingPkgs = error;
+                Global.PendingPkgs |= error;
 
                 if (msg.Length > 0)
                 {
@@ -500,7 +500,7 @@ namespace ScanLink
 
                 error = (SendExcPkgs(ref msg) ? false : true);
 
-                Global.PendingPkgs = error;
+                Global.PendingPkgs |= error;
 
                 if (msg.Length > 0)
                 {
@@ -516,7 +516,7 @@ namespace ScanLink
 
                 error = (SendWhsOutPkgs(ref msg) ? false : true);
 
-                Global.PendingPkgs = error;
+                Global.PendingPkgs |= error;
 
                 if (msg.Length > 0)
                 {
@@ -930,9 +930,10 @@ namespace ScanLink
                         break;
                     }
 
-                    // Reached only when the call threw. The form-wide connError is set here, so
-                    // the caller's later stages are skipped.
-                    connError = true;
+                    // Reached only when the call threw. After the second throw the form-wide
+                    // connError is set, so the caller's later stages are skipped.
+                    if (i == 1)
+                        connError = true;
                 }
                 else
                 {
@@ -967,7 +968,8 @@ namespace ScanLink
                         break;
                     }
 
-                    connError = true;
+                    if (i == 1)
+                        connError = true;
                 }
             }
 

@@ -367,10 +367,10 @@ namespace ScanLink
             this._txtLoad.Text = this._txtLoad.Text.Trim().ToUpper();
 
             //Truncate to 11 characters unless it is a scanned UPST, UPSP or FSTZ code
-            string tmpULD = this._txtULD.Text.Trim().ToUpper();
-            // Substring(0, 4) throws on container codes shorter than 4 characters, including an
-            // empty box. Scanned UPST/UPSP/FSTZ codes keep their full length here because their
-            // trailing check digit is verified and dropped below.
+            // Padded to 4 characters, so that a scanned code shorter than that, or a box that a 'B'
+            // seal cleared, matches no prefix below. Scanned UPST/UPSP/FSTZ codes keep their full
+            // length here because their trailing check digit is verified and dropped below.
+            string tmpULD = this._txtULD.Text.Trim().ToUpper().PadRight(4);
             if (!(_scanned && (((tmpULD.Substring(0, 4) == "UPST") || (tmpULD.Substring(0, 4) == "UPSP")) || (tmpULD.Substring(0, 4) == "FSTZ"))))
             {
                 if (this._txtULD.Text.Length > 11)

@@ -266,7 +266,8 @@ namespace ScanLink
 				Insert.Add("sorttype",Global.SortKey.SortType);
 				Insert.Add("sortdate",Global.SortKey.SortDate);
 				// Milliseconds are dropped. For example, 10:15:30.742 is stored as 10:15:30.
-				DateTime et = new DateTime(System.DateTime.Now.Year, System.DateTime.Now.Month, System.DateTime.Now.Day,System.DateTime.Now.Hour, System.DateTime.Now.Minute, System.DateTime.Now.Second);
+				DateTime now = System.DateTime.Now;
+				DateTime et = new DateTime(now.Year, now.Month, now.Day,now.Hour, now.Minute, now.Second);
 				Insert.Add("eventtime",et);
 				rpkg.ExecuteNonQuery(Insert.BuildInsert("INSERT INTO rpkgs"));
 				res = true;
