@@ -633,13 +633,14 @@ namespace ScanLink
 
                             // The delete carries the current device time, not the stored
                             // eventtime.
+                            DateTime now = DateTime.Now;
                             deleteuld.eventTime = new ScanLink.WebReference.XmlDateTime();
-                            deleteuld.eventTime.year = DateTime.Now.Year;
-                            deleteuld.eventTime.month = DateTime.Now.Month;
-                            deleteuld.eventTime.day = DateTime.Now.Day;
-                            deleteuld.eventTime.hour = DateTime.Now.Hour;
-                            deleteuld.eventTime.minute = DateTime.Now.Minute;
-                            deleteuld.eventTime.second = DateTime.Now.Second;
+                            deleteuld.eventTime.year = now.Year;
+                            deleteuld.eventTime.month = now.Month;
+                            deleteuld.eventTime.day = now.Day;
+                            deleteuld.eventTime.hour = now.Hour;
+                            deleteuld.eventTime.minute = now.Minute;
+                            deleteuld.eventTime.second = now.Second;
 
                             // Called on every try, before each DeleteUld request.
                             Global.webService.RaiseGPRSConnection();

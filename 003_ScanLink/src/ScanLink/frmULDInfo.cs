@@ -299,13 +299,14 @@ namespace ScanLink
                         pf_p0.sortDate.month = Global.SortKey.SortDate.Month;
                         pf_p0.sortDate.day = Global.SortKey.SortDate.Day;
  
+                        DateTime now = DateTime.Now;
                         pf_p0.eventTime = new ScanLink.WebReference.XmlDateTime();
-                        pf_p0.eventTime.year = DateTime.Now.Year;
-                        pf_p0.eventTime.month = DateTime.Now.Month;
-                        pf_p0.eventTime.day = DateTime.Now.Day;
-                        pf_p0.eventTime.hour = DateTime.Now.Hour;
-                        pf_p0.eventTime.minute = DateTime.Now.Minute;
-                        pf_p0.eventTime.second = DateTime.Now.Second;
+                        pf_p0.eventTime.year = now.Year;
+                        pf_p0.eventTime.month = now.Month;
+                        pf_p0.eventTime.day = now.Day;
+                        pf_p0.eventTime.hour = now.Hour;
+                        pf_p0.eventTime.minute = now.Minute;
+                        pf_p0.eventTime.second = now.Second;
 
                         res = Global.webService.OpenUld(pf_p0);
                     }
