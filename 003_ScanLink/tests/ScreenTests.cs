@@ -6,6 +6,7 @@ using System.IO;
 using System.Linq;
 using System.Net;
 using System.Net.Sockets;
+using System.Reflection;
 using System.Text;
 using System.Threading;
 using System.Threading.Tasks;
@@ -454,17 +455,12 @@ namespace ScanLink.Tests
                 Assert.Equal(new[] { "Invalid entry: The number is not in a valid format." }, user.Boxes);
             }
             Assert.Equal(1, Count("rpkgs"));
-            // A batch scan that the service refuses stays pending after the warehouse out scans go.
-            NorleRio.SqlHelper insert = new NorleRio.SqlHelper();
-            insert.Add("tracknum", "1Z12345E6605272234");
-            insert.Add("uldnum", "SEAL-H");
-            insert.Add("sealnum", "SEAL-H");
-            insert.Add("addp", true);
-            insert.Add("remp", false);
-            insert.Add("eventtime", DateTime.Now);
-            SqlStmt pkg = new SqlStmt();
-            pkg.ExecuteNonQuery(insert.BuildInsert("INSERT INTO pkgs"));
-            pkg.Close();
+            // A batch scan, saved as frmScanULD saves it, that the service refuses stays pending after
+            // the warehouse out scans go.
+            Global.BatchMode = true;
+            using (frmScanULD scan = new frmScanULD { uld = new WebReference.XmlUld { uldNumber = "SEAL-H", sealNumber = "SEAL-H" } })
+                typeof(frmScanULD).GetMethod("SavePkg", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(scan, new object[] { "1Z12345E6605272234" });
+            Global.BatchMode = false;
             int mark = Mark();
             SyncNow(null, true);
             Assert.Contains("WhseOutScan: success", suite.ServedSince(mark, "WhseOutScan: success"));
