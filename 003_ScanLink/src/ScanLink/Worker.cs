@@ -44,7 +44,7 @@ namespace ScanLink
             // Timing uses the tick difference of DateTime.Now, so a clock change during a retry
             // shortens or lengthens the wait.
             TimeSpan retryStartTime = TimeSpan.FromTicks(System.DateTime.Now.Ticks);
-            TimeSpan octoberTime, retryDataTime;
+            TimeSpan currentTime, retryElapsedTime;
             int lastSecond = -1;
             bool transmitAttempt;
 
@@ -56,18 +56,18 @@ namespace ScanLink
                 // Did a RETRY fail?
                 if (retryActive)
                 {
-                    octoberTime = TimeSpan.FromTicks(System.DateTime.Now.Ticks);
-                    retryDataTime = octoberTime.Subtract(retryStartTime);
+                    currentTime = TimeSpan.FromTicks(System.DateTime.Now.Ticks);
+                    retryElapsedTime = currentTime.Subtract(retryStartTime);
                     // The countdown text is refreshed only once per elapsed second; with a 30000
                     // ms pause it reads 30, 29, and so on.
-                    if ((int)retryDataTime.TotalSeconds != lastSecond)
+                    if ((int)retryElapsedTime.TotalSeconds != lastSecond)
                     {
-                        lastSecond = (int)retryDataTime.TotalSeconds;
-                        MyStatusUpdate("Retry in " + (naptime / 1000 - (int)retryDataTime.TotalSeconds).ToString() + " seconds");
+                        lastSecond = (int)retryElapsedTime.TotalSeconds;
+                        MyStatusUpdate("Retry in " + (naptime / 1000 - (int)retryElapsedTime.TotalSeconds).ToString() + " seconds");
                     }
                     // While a retry is pending, nothing is sent until naptime milliseconds have
                     // passed since the failure.
-                    transmitAttempt = retryDataTime.TotalMilliseconds >= naptime;
+                    transmitAttempt = retryElapsedTime.TotalMilliseconds >= naptime;
                 }
 
                 if (transmitAttempt)
@@ -100,7 +100,7 @@ namespace ScanLink
                         // next pass, so each batch holds the records of one seal only.
                         if (sealNumber != values[1]) break;
                         uldList.Add(ud);
-                        if (uldList.Count == 50) break;
+                        if (uldList.Count == Global.Const.MAX_BATCH) break;
                     }
                     fileReader.Close();
                     if (uldList.Count > 0)
@@ -226,14 +226,12 @@ namespace ScanLink
                 // same records are sent again after the retry pause.
                 if (addResp.success)
                 {
-                    int erase_count = 0;
                     FileUtil fileReadWriter = FileUtil.NewFileUtil("data.txt");
                     foreach (UldData ud in list)
                     {
                         // Each record is removed by the file offset read in DoWork, so data.txt
                         // must not be rewritten between reading and deleting.
                         fileReadWriter.Delete(ud.offset);
-                        erase_count++;
                     }
                     fileReadWriter.Truncate();
                     fileReadWriter.Close();
