@@ -275,40 +275,40 @@ namespace ScanLink
 
                 // Tries the web service call at most twice; any exception is swallowed and treated
                 // as no response.
-                for (int i = 0; i < 2; i++)
+                for (int i = 0; i < Global.Const.MAX_RETRIES; i++)
                 {
                     try
                     {
-                        ScanLink.WebReference.OpenUldRequest pf_p0 = new ScanLink.WebReference.OpenUldRequest();
+                        ScanLink.WebReference.OpenUldRequest openuld = new ScanLink.WebReference.OpenUldRequest();
                         // Each attempt rebuilds the request, so eventTime is the time of that
                         // attempt.
-                        pf_p0.appVersion = System.Reflection.Assembly.GetExecutingAssembly().GetName().Version.ToString();
-                        pf_p0.deviceName = Global.GetRegDeviceID();
-                        pf_p0.location = MyAppSettings.Default.Location;
-                        pf_p0.userName = MyAppSettings.Default.UserName;
-                        pf_p0.key = MyAppSettings.Default.TODKey;
-                        pf_p0.sealNumber = _txtSeal.Text;
-                        pf_p0.uldNumber = _txtULD.Text;
-                        pf_p0.loadChartId = loadSum.loadChartId;
-                        pf_p0.mvmtNum = loadSum.mvmtNum;
-                        pf_p0.mvmtType = loadSum.mvmtType;
+                        openuld.appVersion = System.Reflection.Assembly.GetExecutingAssembly().GetName().Version.ToString();
+                        openuld.deviceName = Global.GetRegDeviceID();
+                        openuld.location = MyAppSettings.Default.Location;
+                        openuld.userName = MyAppSettings.Default.UserName;
+                        openuld.key = MyAppSettings.Default.TODKey;
+                        openuld.sealNumber = _txtSeal.Text;
+                        openuld.uldNumber = _txtULD.Text;
+                        openuld.loadChartId = loadSum.loadChartId;
+                        openuld.mvmtNum = loadSum.mvmtNum;
+                        openuld.mvmtType = loadSum.mvmtType;
 
-                        pf_p0.sortType = Global.SortKey.SortType;
-                        pf_p0.sortDate = new ScanLink.WebReference.XmlDate();
-                        pf_p0.sortDate.year = Global.SortKey.SortDate.Year;
-                        pf_p0.sortDate.month = Global.SortKey.SortDate.Month;
-                        pf_p0.sortDate.day = Global.SortKey.SortDate.Day;
+                        openuld.sortType = Global.SortKey.SortType;
+                        openuld.sortDate = new ScanLink.WebReference.XmlDate();
+                        openuld.sortDate.year = Global.SortKey.SortDate.Year;
+                        openuld.sortDate.month = Global.SortKey.SortDate.Month;
+                        openuld.sortDate.day = Global.SortKey.SortDate.Day;
  
                         DateTime now = DateTime.Now;
-                        pf_p0.eventTime = new ScanLink.WebReference.XmlDateTime();
-                        pf_p0.eventTime.year = now.Year;
-                        pf_p0.eventTime.month = now.Month;
-                        pf_p0.eventTime.day = now.Day;
-                        pf_p0.eventTime.hour = now.Hour;
-                        pf_p0.eventTime.minute = now.Minute;
-                        pf_p0.eventTime.second = now.Second;
+                        openuld.eventTime = new ScanLink.WebReference.XmlDateTime();
+                        openuld.eventTime.year = now.Year;
+                        openuld.eventTime.month = now.Month;
+                        openuld.eventTime.day = now.Day;
+                        openuld.eventTime.hour = now.Hour;
+                        openuld.eventTime.minute = now.Minute;
+                        openuld.eventTime.second = now.Second;
 
-                        res = Global.webService.OpenUld(pf_p0);
+                        res = Global.webService.OpenUld(openuld);
                     }
                     catch
                     {
