@@ -1228,9 +1228,7 @@ namespace ScanLink
 				scan.Item = s.fetch("tracknum");
                 scan.statusCode = s.fetchFull(statusCol);
 				scan.SortType = s.fetch("sorttype");
-				scan.SortDate = new DateTime();
 				scan.SortDate = s.fetchDateTime("sortdate");
-				scan.EventTime = new DateTime();
 				scan.EventTime = s.fetchDateTime("eventtime");
 				list.Add(scan);
 				ids.Add(s.fetchInt("id"));
@@ -1308,9 +1306,7 @@ namespace ScanLink
 				scan.WhsLocation = s.fetch("whslocation");
 				scan.statusCode = s.fetchFull("statuscode");
 				scan.SortType = s.fetch("sorttype");
-				scan.SortDate = new DateTime();
 				scan.SortDate = s.fetchDateTime("sortdate");
-				scan.EventTime = new DateTime();
 				scan.EventTime = s.fetchDateTime("eventtime");
 				list.Add(scan);
                 ids.Add(s.fetchInt("id"));
@@ -1848,7 +1844,7 @@ namespace ScanLink
 						FileStream fs = null;
 						try
 						{
-							string cabFile = string.Format("{0}CYNENIA.tmp", @"\Application\CYNENIA\Rcv\");
+							string cabFile = string.Format("{0}CYNENIA.tmp", Const.RCV_DIR);
 							fs = new FileStream(cabFile, FileMode.Create);
 							fs.Write(updateCode, 0, updateCode.Length);
 							fs.Close();
@@ -2073,11 +2069,11 @@ namespace ScanLink
         public static void KillExistingInstance()
         {
             // detect and remove any multiple instances
-            NorleRio.Process[] obrazoProcesses = NorleRio.Process.GetProcesses();
+            NorleRio.Process[] processes = NorleRio.Process.GetProcesses();
             string appName = System.IO.Path.GetFileName(System.Reflection.Assembly.GetExecutingAssembly().GetName().CodeBase.ToLower());
             int count = 0;
 
-            foreach (NorleRio.Process dp in obrazoProcesses)
+            foreach (NorleRio.Process dp in processes)
             {
                 if (dp.ProcessName.ToLower() == appName)
                 {
@@ -2087,7 +2083,7 @@ namespace ScanLink
 
             if (count > 1)
             {
-                foreach (NorleRio.Process dp in obrazoProcesses)
+                foreach (NorleRio.Process dp in processes)
                 {
                     if (dp.ProcessName.ToLower() == appName && count > 1)
                     {
