@@ -279,7 +279,7 @@ namespace ScanLink
 
                         // Each call gets at most two tries. A null response means both tries
                         // threw, and msg then holds the last exception text.
-                        for (j = 0; j < 2; j++)
+                        for (j = 0; j < Global.Const.MAX_RETRIES; j++)
                         {
                             msg = "";
 
@@ -297,8 +297,7 @@ namespace ScanLink
                                 openuld.mvmtType = sql.fetch("mvmttype");
                                 openuld.sortType = sql.fetch("sorttype");
 
-                                DateTime date = new DateTime();
-                                date = sql.fetchDateTime("sortdate");
+                                DateTime date = sql.fetchDateTime("sortdate");
                                 openuld.sortDate = new ScanLink.WebReference.XmlDate();
                                 openuld.sortDate.year = date.Year;
                                 openuld.sortDate.month = date.Month;
@@ -401,7 +400,7 @@ namespace ScanLink
 
                         // A batch ends after 50 lines, or before the first line whose sort type
                         // differs from the one on the first line; that line waits for the next pass.
-                        if (lastStype != str[1] || counter > 50)
+                        if (lastStype != str[1] || counter > Global.Const.MAX_BATCH)
                         {
                             break;
                         }
@@ -450,7 +449,7 @@ namespace ScanLink
 
                 // Each Send*Pkgs stage below writes its own result into error, and a failed stage
                 // leaves Global.PendingPkgs set for the stages after it.
-                error = (SendBatchPkgs(ref msg) ? false : true);
+                error = !SendBatchPkgs(ref msg);
 
                 Global.PendingPkgs = error;
 
@@ -466,7 +465,7 @@ namespace ScanLink
                 UpdateInfo("Sending Warehouse Scans");
                 msg = "";
 
-                error = (SendWhsPkgs(ref msg) ? false : true);
+                error = !SendWhsPkgs(ref msg);
 
                 Global.PendingPkgs |= error;
 
@@ -482,7 +481,7 @@ namespace ScanLink
                 UpdateInfo("Sending Inbound Scans");
                 msg = "";
 
-                error = (SendInbPkgs(ref msg) ? false : true);
+                error = !SendInbPkgs(ref msg);
 
                 Global.PendingPkgs |= error;
 
@@ -498,7 +497,7 @@ namespace ScanLink
                 UpdateInfo("Sending Exception Scans");
                 msg = "";
 
-                error = (SendExcPkgs(ref msg) ? false : true);
+                error = !SendExcPkgs(ref msg);
 
                 Global.PendingPkgs |= error;
 
@@ -514,7 +513,7 @@ namespace ScanLink
                 UpdateInfo("Sending Warehouse Out Scans");
                 msg = "";
 
-                error = (SendWhsOutPkgs(ref msg) ? false : true);
+                error = !SendWhsOutPkgs(ref msg);
 
                 Global.PendingPkgs |= error;
 
@@ -543,7 +542,7 @@ namespace ScanLink
                 {
                     res3 = null;
 
-                    for (i = 0; i < 2; i++)
+                    for (i = 0; i < Global.Const.MAX_RETRIES; i++)
                     {
                         msg = "";
 
@@ -557,8 +556,7 @@ namespace ScanLink
                             closeuld.sealNumber = sql.fetch("sealnum");
                             closeuld.pctFull = sql.fetchInt("prcFull");
 
-                            DateTime date = new DateTime();
-                            date = sql.fetchDateTime("eventtime");
+                            DateTime date = sql.fetchDateTime("eventtime");
 
                             closeuld.eventTime = new ScanLink.WebReference.XmlDateTime();
                             closeuld.eventTime.year = date.Year;
@@ -618,7 +616,7 @@ namespace ScanLink
                 {
                     res4 = null;
 
-                    for (i = 0; i < 2; i++)
+                    for (i = 0; i < Global.Const.MAX_RETRIES; i++)
                     {
                         msg = "";
 
@@ -712,17 +710,16 @@ namespace ScanLink
 
                     Cursor.Current = Cursors.WaitCursor;
 
-                    DateTime date = new DateTime();
                     // Open containers are fetched for three sort dates: yesterday, today and
                     // tomorrow. For example, if today is the 10th, the dates are the 9th, 10th and
                     // 11th.
-                    date = DateTime.Today.AddDays(-1);
+                    DateTime date = DateTime.Today.AddDays(-1);
 
                     for (i = 0; i < 3; i++)
                     {
                         ScanLink.WebReference.GetOpenUldsResponse res3 = null;
 
-                        for (j = 0; j < 2; j++)
+                        for (j = 0; j < Global.Const.MAX_RETRIES; j++)
                         {
                             msg = "";
 
@@ -842,7 +839,7 @@ namespace ScanLink
                 }
                 else
                 {
-                    lstInfo.Items.Insert(lstInfo.Items.Count, message.Substring(0));
+                    lstInfo.Items.Insert(lstInfo.Items.Count, message);
                     message = "";
                 }
             }
@@ -896,7 +893,7 @@ namespace ScanLink
 
             // Only a null response, caused by an exception, leads to a second try. A reply with
             // success false ends the loop at once and fills errMsg from msgName.
-            for (int i = 0; i < 2; i++)
+            for (int i = 0; i < Global.Const.MAX_RETRIES; i++)
             {
                 if (addp)
                 {
@@ -933,7 +930,7 @@ namespace ScanLink
 
                     // Reached only when the call threw. After the second throw the form-wide
                     // connError is set, so the caller's later stages are skipped.
-                    if (i == 1)
+                    if (i == Global.Const.MAX_RETRIES - 1)
                         connError = true;
                 }
                 else
@@ -969,7 +966,7 @@ namespace ScanLink
                         break;
                     }
 
-                    if (i == 1)
+                    if (i == Global.Const.MAX_RETRIES - 1)
                         connError = true;
                 }
             }
@@ -978,14 +975,12 @@ namespace ScanLink
             // batch stays in the file for the next sync. Truncate runs after all the deletes.
             if (!error && !batch)
             {
-                int counter2 = 0;
 
                 NorleRio.FileUtil fu = NorleRio.FileUtil.NewFileUtil("data.txt");
 
                 foreach (UldData xmlevent in list)
                 {
                     fu.Delete(xmlevent.offset);
-                    counter2++;
                 }
 
                 fu.Truncate();
@@ -1030,7 +1025,7 @@ namespace ScanLink
                     // Checked before the row is added, so the row that breaks the batch becomes
                     // the first row of the next pass. The add or remove kind of a batch is taken
                     // from its first row.
-                    if (list.Count == 50 || ((list.Count > 0) && (seal != sql.fetch("sealnum") || (addp && !sql.fetchBool("addp")) || (!addp && !sql.fetchBool("remp")))))
+                    if (list.Count == Global.Const.MAX_BATCH || ((list.Count > 0) && (seal != sql.fetch("sealnum") || (addp && !sql.fetchBool("addp")) || (!addp && !sql.fetchBool("remp")))))
                     {
                         break;
                     }
@@ -1041,8 +1036,7 @@ namespace ScanLink
                     ScanLink.WebReference.XmlEvent scan = new ScanLink.WebReference.XmlEvent();
                     scan.item = sql.fetch("tracknum");
 
-                    DateTime date = new DateTime();
-                    date = sql.fetchDateTime("eventtime");
+                    DateTime date = sql.fetchDateTime("eventtime");
                     scan.time = new ScanLink.WebReference.XmlDateTime();
                     scan.time.year = date.Year;
                     scan.time.month = date.Month;
@@ -1146,7 +1140,7 @@ namespace ScanLink
                 {
                     // Checked before the row is added, so a new location or the 51st row starts
                     // the next pass.
-                    if ((list.Count > 0 && whseloc != sql.fetch("whslocation")) || list.Count == 50)
+                    if ((list.Count > 0 && whseloc != sql.fetch("whslocation")) || list.Count == Global.Const.MAX_BATCH)
                     {
                         break;
                     }
@@ -1159,8 +1153,7 @@ namespace ScanLink
                     scan.statusCode = sql.fetchFull("statuscode");
                     scan.sortType = sql.fetch("sorttype");
 
-                    DateTime date = new DateTime();
-                    date = sql.fetchDateTime("sortdate");
+                    DateTime date = sql.fetchDateTime("sortdate");
                     scan.sortDate = new ScanLink.WebReference.XmlDate();
                     scan.sortDate.year = date.Year;
                     scan.sortDate.month = date.Month;
@@ -1190,7 +1183,6 @@ namespace ScanLink
 
                     foreach (ScanLink.WebReference.XmlWhseEvent scan in list)
                     {
-                        events[counter] = new ScanLink.WebReference.XmlWhseEvent();
                         events[counter] = scan;
                         counter++;
                     }
@@ -1198,7 +1190,7 @@ namespace ScanLink
                     ScanLink.WebReference.WhseScanResponse res2 = null;
                     ScanLink.WebReference.WhseScanRequest scanRequest = new ScanLink.WebReference.WhseScanRequest();
 
-                    for (int i = 0; i < 2; i++)
+                    for (int i = 0; i < Global.Const.MAX_RETRIES; i++)
                     {
                         errMsg = "";
 
@@ -1284,7 +1276,7 @@ namespace ScanLink
 
                 while (sql.Read())
                 {
-                    if (list.Count == 50)
+                    if (list.Count == Global.Const.MAX_BATCH)
                     {
                         break;
                     }
@@ -1294,8 +1286,7 @@ namespace ScanLink
                     scan.statusCode = sql.fetchFull("statuscode");
                     scan.sortType = sql.fetch("sorttype");
 
-                    DateTime date = new DateTime();
-                    date = sql.fetchDateTime("sortdate");
+                    DateTime date = sql.fetchDateTime("sortdate");
                     scan.sortDate = new ScanLink.WebReference.XmlDate();
                     scan.sortDate.year = date.Year;
                     scan.sortDate.month = date.Month;
@@ -1325,7 +1316,6 @@ namespace ScanLink
 
                     foreach (ScanLink.WebReference.XmlScanEvent scan in list)
                     {
-                        events[counter] = new ScanLink.WebReference.XmlScanEvent();
                         events[counter] = scan;
                         counter++;
                     }
@@ -1333,7 +1323,7 @@ namespace ScanLink
                     ScanLink.WebReference.ScanResponse res2 = null;
                     ScanLink.WebReference.ScanRequest scanRequest = new ScanLink.WebReference.ScanRequest();
 
-                    for (int i = 0; i < 2; i++)
+                    for (int i = 0; i < Global.Const.MAX_RETRIES; i++)
                     {
                         errMsg = "";
 
@@ -1418,7 +1408,7 @@ namespace ScanLink
 
                 while (sql.Read())
                 {
-                    if (list.Count == 50)
+                    if (list.Count == Global.Const.MAX_BATCH)
                     {
                         break;
                     }
@@ -1441,8 +1431,7 @@ namespace ScanLink
                     scan.statusCode = sql.fetchFull("exceptcode");
                     scan.sortType = sql.fetch("sorttype");
 
-                    DateTime date = new DateTime();
-                    date = sql.fetchDateTime("sortdate");
+                    DateTime date = sql.fetchDateTime("sortdate");
                     scan.sortDate = new ScanLink.WebReference.XmlDate();
                     scan.sortDate.year = date.Year;
                     scan.sortDate.month = date.Month;
@@ -1472,7 +1461,6 @@ namespace ScanLink
 
                     foreach (ScanLink.WebReference.XmlXcpEvent scan in list)
                     {
-                        events[counter] = new ScanLink.WebReference.XmlXcpEvent();
                         events[counter] = scan;
                         counter++;
                     }
@@ -1480,7 +1468,7 @@ namespace ScanLink
                     ScanLink.WebReference.XcpScanResponse res2 = null;
                     ScanLink.WebReference.XcpScanRequest scanRequest = new ScanLink.WebReference.XcpScanRequest();
 
-                    for (int i = 0; i < 2; i++)
+                    for (int i = 0; i < Global.Const.MAX_RETRIES; i++)
                     {
                         errMsg = "";
 
@@ -1565,7 +1553,7 @@ namespace ScanLink
 
                 while (sql.Read())
                 {
-                    if (list.Count == 50)
+                    if (list.Count == Global.Const.MAX_BATCH)
                     {
                         break;
                     }
@@ -1575,8 +1563,7 @@ namespace ScanLink
                     scan.statusCode = sql.fetchFull("statuscode");
                     scan.sortType = sql.fetch("sorttype");
 
-                    DateTime date = new DateTime();
-                    date = sql.fetchDateTime("sortdate");
+                    DateTime date = sql.fetchDateTime("sortdate");
                     scan.sortDate = new ScanLink.WebReference.XmlDate();
                     scan.sortDate.year = date.Year;
                     scan.sortDate.month = date.Month;
@@ -1606,7 +1593,6 @@ namespace ScanLink
 
                     foreach (ScanLink.WebReference.XmlScanEvent scan in list)
                     {
-                        events[counter] = new ScanLink.WebReference.XmlScanEvent();
                         events[counter] = scan;
                         counter++;
                     }
@@ -1614,7 +1600,7 @@ namespace ScanLink
                     ScanLink.WebReference.WhseOutScanResponse res2 = null;
                     ScanLink.WebReference.WhseOutScanRequest scanRequest = new ScanLink.WebReference.WhseOutScanRequest();
 
-                    for (int i = 0; i < 2; i++)
+                    for (int i = 0; i < Global.Const.MAX_RETRIES; i++)
                     {
                         errMsg = "";
 
