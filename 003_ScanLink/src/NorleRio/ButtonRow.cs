@@ -39,7 +39,6 @@ namespace NorleRio
 			string[] textdata = new string[data.Length+1];
 			System.Array.Copy(data, 0, textdata, 0, data.Length);
 			textdata[data.Length] = text;
-			data = null;
 			data = textdata;
 			buttons.Clear();
 			InitButtons();

@@ -59,8 +59,6 @@ namespace NorleRio
 		{
 			this.Font = new Font("Tahoma", 10, FontStyle.Bold);
 
-            Font = base.Font;
-
 			blackPen = new Pen(Color.Black);
 			buttonArray = new ArrayList();
 			rows = new ArrayList();
@@ -117,25 +115,25 @@ namespace NorleRio
 		/// </summary>
 		public static int XFactor(int x)
 		{
-			double f =(double) (System.Windows.Forms.Screen.PrimaryScreen.Bounds.Width / 240.0);
+			double f = System.Windows.Forms.Screen.PrimaryScreen.Bounds.Width / 240.0;
 			return (int) (f * x);
 		}
 
 		public static int YFactor(int y)
 		{
-			double f = (double) (System.Windows.Forms.Screen.PrimaryScreen.Bounds.Height / 320.0);
+			double f = System.Windows.Forms.Screen.PrimaryScreen.Bounds.Height / 320.0;
 			return (int) (f * y);
 		}
 
 		public static int FactorX(int x)
 		{
-			double f =(double) (System.Windows.Forms.Screen.PrimaryScreen.Bounds.Width / 240.0);
+			double f = System.Windows.Forms.Screen.PrimaryScreen.Bounds.Width / 240.0;
 			return (int) (x / f);
 		}
 
 		public static int FactorY(int y)
 		{
-			double f = (double) (System.Windows.Forms.Screen.PrimaryScreen.Bounds.Height / 320.0);
+			double f = System.Windows.Forms.Screen.PrimaryScreen.Bounds.Height / 320.0;
 			return (int) (y / f);
 		}
 		
