@@ -8,7 +8,7 @@ Module Module1
 
         Else
             Dim wMCTSL As New cyneniaService.cyneniaService
-            Dim pMCTSL As New cyneniaService.PingResponse()
+            Dim pMCTSL As cyneniaService.PingResponse
             Dim mRecvMCTSL As New cyneniaService.PingRequest
             mRecvMCTSL.key = "YOUR-PING-KEY"
 
