@@ -406,14 +406,13 @@ namespace ScanLink
                 // check the format of scanned container codes
                 if (_scanned)
                 {
-                    string strULD = tmpULD;
-                    if (((strULD.Substring(0, 4) == "UPST") || (strULD.Substring(0, 4) == "UPSP") || (strULD.Substring(0, 4) == "NONZ") || (strULD.Substring(0, 4) == "FSTZ")))
+                    if (((tmpULD.Substring(0, 4) == "UPST") || (tmpULD.Substring(0, 4) == "UPSP") || (tmpULD.Substring(0, 4) == "NONZ") || (tmpULD.Substring(0, 4) == "FSTZ")))
                     {
-                        if (ValidateULD(strULD))
+                        if (ValidateULD(tmpULD))
                         {	// valid check digit: drop it from the code
                             // E.g. a valid 12-character scanned code is stored as its first 11
                             // characters.
-                            this._txtULD.Text = strULD.Substring(0, strULD.Length - 1);
+                            this._txtULD.Text = tmpULD.Substring(0, tmpULD.Length - 1);
                         }
                         else
                         {
