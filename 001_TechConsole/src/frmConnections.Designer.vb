@@ -24,7 +24,7 @@ Partial Class frmConnections
     Private Sub InitializeComponent()
         Me.mainMenu1 = New System.Windows.Forms.MainMenu()
         Me.optDALSALORWiFi = New System.Windows.Forms.RadioButton()
-        Me.opfNonDALSALORWiFi = New System.Windows.Forms.RadioButton()
+        Me.optNonDALSALORWiFi = New System.Windows.Forms.RadioButton()
         Me.Button1 = New System.Windows.Forms.Button()
         Me.Button2 = New System.Windows.Forms.Button()
         Me.Label1 = New System.Windows.Forms.Label()
@@ -39,13 +39,13 @@ Partial Class frmConnections
         Me.optDALSALORWiFi.TabIndex = 0
         Me.optDALSALORWiFi.Text = "DALSALOR Brown Wi-Fi"
         '
-        'opfNonDALSALORWiFi
+        'optNonDALSALORWiFi
         '
-        Me.opfNonDALSALORWiFi.Location = New System.Drawing.Point(90, 104)
-        Me.opfNonDALSALORWiFi.Name = "opfNonDALSALORWiFi"
-        Me.opfNonDALSALORWiFi.Size = New System.Drawing.Size(150, 20)
-        Me.opfNonDALSALORWiFi.TabIndex = 1
-        Me.opfNonDALSALORWiFi.Text = "Non DALSALOR Wi-Fi"
+        Me.optNonDALSALORWiFi.Location = New System.Drawing.Point(90, 104)
+        Me.optNonDALSALORWiFi.Name = "optNonDALSALORWiFi"
+        Me.optNonDALSALORWiFi.Size = New System.Drawing.Size(150, 20)
+        Me.optNonDALSALORWiFi.TabIndex = 1
+        Me.optNonDALSALORWiFi.Text = "Non DALSALOR Wi-Fi"
         '
         'Button1
         '
@@ -89,7 +89,7 @@ Partial Class frmConnections
         Me.Controls.Add(Me.Label1)
         Me.Controls.Add(Me.Button2)
         Me.Controls.Add(Me.Button1)
-        Me.Controls.Add(Me.opfNonDALSALORWiFi)
+        Me.Controls.Add(Me.optNonDALSALORWiFi)
         Me.Controls.Add(Me.optDALSALORWiFi)
         Me.MaximizeBox = False
         Me.Menu = Me.mainMenu1
@@ -101,7 +101,7 @@ Partial Class frmConnections
 
     End Sub
     Friend WithEvents optDALSALORWiFi As System.Windows.Forms.RadioButton
-    Friend WithEvents opfNonDALSALORWiFi As System.Windows.Forms.RadioButton
+    Friend WithEvents optNonDALSALORWiFi As System.Windows.Forms.RadioButton
     Friend WithEvents Button1 As System.Windows.Forms.Button
     Friend WithEvents Button2 As System.Windows.Forms.Button
     Friend WithEvents Label1 As System.Windows.Forms.Label
